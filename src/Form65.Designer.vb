@@ -1,0 +1,759 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form65
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+    'Windows フォーム デザイナーを使用して変更できます。  
+    'コード エディターを使って変更しないでください。
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Button10 = New System.Windows.Forms.Button()
+        Me.ComboBox39 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox38 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox37 = New System.Windows.Forms.ComboBox()
+        Me.Button9 = New System.Windows.Forms.Button()
+        Me.Button8 = New System.Windows.Forms.Button()
+        Me.Button5 = New System.Windows.Forms.Button()
+        Me.Button4 = New System.Windows.Forms.Button()
+        Me.Button3 = New System.Windows.Forms.Button()
+        Me.ComboBox34 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox33 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox32 = New System.Windows.Forms.ComboBox()
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.ComboBox31 = New System.Windows.Forms.ComboBox()
+        Me.RadioButton2 = New System.Windows.Forms.RadioButton()
+        Me.RadioButton1 = New System.Windows.Forms.RadioButton()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.Label31 = New System.Windows.Forms.Label()
+        Me.Label16 = New System.Windows.Forms.Label()
+        Me.ComboBox16 = New System.Windows.Forms.ComboBox()
+        Me.Label17 = New System.Windows.Forms.Label()
+        Me.ComboBox17 = New System.Windows.Forms.ComboBox()
+        Me.Label18 = New System.Windows.Forms.Label()
+        Me.ComboBox18 = New System.Windows.Forms.ComboBox()
+        Me.Label19 = New System.Windows.Forms.Label()
+        Me.ComboBox19 = New System.Windows.Forms.ComboBox()
+        Me.Label20 = New System.Windows.Forms.Label()
+        Me.ComboBox20 = New System.Windows.Forms.ComboBox()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.ComboBox11 = New System.Windows.Forms.ComboBox()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.ComboBox12 = New System.Windows.Forms.ComboBox()
+        Me.Label13 = New System.Windows.Forms.Label()
+        Me.ComboBox13 = New System.Windows.Forms.ComboBox()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.ComboBox14 = New System.Windows.Forms.ComboBox()
+        Me.Label15 = New System.Windows.Forms.Label()
+        Me.ComboBox15 = New System.Windows.Forms.ComboBox()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.ComboBox10 = New System.Windows.Forms.ComboBox()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.ComboBox9 = New System.Windows.Forms.ComboBox()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.ComboBox8 = New System.Windows.Forms.ComboBox()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.ComboBox7 = New System.Windows.Forms.ComboBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.ComboBox6 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox5 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox4 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox3 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox2 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox1 = New System.Windows.Forms.ComboBox()
+        Me.SuspendLayout()
+        '
+        'Button10
+        '
+        Me.Button10.Location = New System.Drawing.Point(329, 283)
+        Me.Button10.Name = "Button10"
+        Me.Button10.Size = New System.Drawing.Size(70, 28)
+        Me.Button10.TabIndex = 1138
+        Me.Button10.Text = "問題選択4"
+        Me.Button10.UseVisualStyleBackColor = True
+        '
+        'ComboBox39
+        '
+        Me.ComboBox39.FormattingEnabled = True
+        Me.ComboBox39.Location = New System.Drawing.Point(266, 287)
+        Me.ComboBox39.Name = "ComboBox39"
+        Me.ComboBox39.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox39.TabIndex = 1137
+        Me.ComboBox39.Text = "F6"
+        '
+        'ComboBox38
+        '
+        Me.ComboBox38.FormattingEnabled = True
+        Me.ComboBox38.Location = New System.Drawing.Point(26, 378)
+        Me.ComboBox38.Name = "ComboBox38"
+        Me.ComboBox38.Size = New System.Drawing.Size(163, 20)
+        Me.ComboBox38.TabIndex = 1136
+        '
+        'ComboBox37
+        '
+        Me.ComboBox37.FormattingEnabled = True
+        Me.ComboBox37.Location = New System.Drawing.Point(26, 335)
+        Me.ComboBox37.Name = "ComboBox37"
+        Me.ComboBox37.Size = New System.Drawing.Size(163, 20)
+        Me.ComboBox37.TabIndex = 1135
+        '
+        'Button9
+        '
+        Me.Button9.Location = New System.Drawing.Point(200, 378)
+        Me.Button9.Name = "Button9"
+        Me.Button9.Size = New System.Drawing.Size(56, 22)
+        Me.Button9.TabIndex = 1134
+        Me.Button9.Text = "呼込"
+        Me.Button9.UseVisualStyleBackColor = True
+        '
+        'Button8
+        '
+        Me.Button8.Location = New System.Drawing.Point(200, 335)
+        Me.Button8.Name = "Button8"
+        Me.Button8.Size = New System.Drawing.Size(56, 22)
+        Me.Button8.TabIndex = 1133
+        Me.Button8.Text = "保存"
+        Me.Button8.UseVisualStyleBackColor = True
+        '
+        'Button5
+        '
+        Me.Button5.Location = New System.Drawing.Point(329, 228)
+        Me.Button5.Name = "Button5"
+        Me.Button5.Size = New System.Drawing.Size(70, 28)
+        Me.Button5.TabIndex = 1132
+        Me.Button5.Text = "問題選択4"
+        Me.Button5.UseVisualStyleBackColor = True
+        '
+        'Button4
+        '
+        Me.Button4.Location = New System.Drawing.Point(329, 177)
+        Me.Button4.Name = "Button4"
+        Me.Button4.Size = New System.Drawing.Size(70, 28)
+        Me.Button4.TabIndex = 1131
+        Me.Button4.Text = "問題選択3"
+        Me.Button4.UseVisualStyleBackColor = True
+        '
+        'Button3
+        '
+        Me.Button3.Location = New System.Drawing.Point(329, 122)
+        Me.Button3.Name = "Button3"
+        Me.Button3.Size = New System.Drawing.Size(70, 28)
+        Me.Button3.TabIndex = 1130
+        Me.Button3.Text = "問題選択2"
+        Me.Button3.UseVisualStyleBackColor = True
+        '
+        'ComboBox34
+        '
+        Me.ComboBox34.FormattingEnabled = True
+        Me.ComboBox34.Location = New System.Drawing.Point(266, 233)
+        Me.ComboBox34.Name = "ComboBox34"
+        Me.ComboBox34.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox34.TabIndex = 1129
+        Me.ComboBox34.Text = "F5"
+        '
+        'ComboBox33
+        '
+        Me.ComboBox33.FormattingEnabled = True
+        Me.ComboBox33.Location = New System.Drawing.Point(266, 179)
+        Me.ComboBox33.Name = "ComboBox33"
+        Me.ComboBox33.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox33.TabIndex = 1128
+        Me.ComboBox33.Text = "F4"
+        '
+        'ComboBox32
+        '
+        Me.ComboBox32.FormattingEnabled = True
+        Me.ComboBox32.Location = New System.Drawing.Point(266, 127)
+        Me.ComboBox32.Name = "ComboBox32"
+        Me.ComboBox32.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox32.TabIndex = 1127
+        Me.ComboBox32.Text = "F3"
+        '
+        'Button2
+        '
+        Me.Button2.Location = New System.Drawing.Point(329, 69)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(70, 28)
+        Me.Button2.TabIndex = 1126
+        Me.Button2.Text = "問題選択1"
+        Me.Button2.UseVisualStyleBackColor = True
+        '
+        'ComboBox31
+        '
+        Me.ComboBox31.FormattingEnabled = True
+        Me.ComboBox31.Location = New System.Drawing.Point(266, 74)
+        Me.ComboBox31.Name = "ComboBox31"
+        Me.ComboBox31.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox31.TabIndex = 1125
+        Me.ComboBox31.Text = "F2"
+        '
+        'RadioButton2
+        '
+        Me.RadioButton2.AutoSize = True
+        Me.RadioButton2.Location = New System.Drawing.Point(347, 382)
+        Me.RadioButton2.Name = "RadioButton2"
+        Me.RadioButton2.Size = New System.Drawing.Size(47, 16)
+        Me.RadioButton2.TabIndex = 1124
+        Me.RadioButton2.Text = "細字"
+        Me.RadioButton2.UseVisualStyleBackColor = True
+        '
+        'RadioButton1
+        '
+        Me.RadioButton1.AutoSize = True
+        Me.RadioButton1.Checked = True
+        Me.RadioButton1.Location = New System.Drawing.Point(294, 382)
+        Me.RadioButton1.Name = "RadioButton1"
+        Me.RadioButton1.Size = New System.Drawing.Size(47, 16)
+        Me.RadioButton1.TabIndex = 1123
+        Me.RadioButton1.TabStop = True
+        Me.RadioButton1.Text = "太字"
+        Me.RadioButton1.UseVisualStyleBackColor = True
+        '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(295, 332)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(100, 29)
+        Me.Button1.TabIndex = 1122
+        Me.Button1.Text = "印刷実行"
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'Label31
+        '
+        Me.Label31.AutoSize = True
+        Me.Label31.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label31.Location = New System.Drawing.Point(12, 9)
+        Me.Label31.Name = "Label31"
+        Me.Label31.Size = New System.Drawing.Size(145, 16)
+        Me.Label31.TabIndex = 1121
+        Me.Label31.Text = "問題選択指定form"
+        '
+        'Label16
+        '
+        Me.Label16.AutoSize = True
+        Me.Label16.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label16.Location = New System.Drawing.Point(177, 214)
+        Me.Label16.Name = "Label16"
+        Me.Label16.Size = New System.Drawing.Size(38, 16)
+        Me.Label16.TabIndex = 1120
+        Me.Label16.Text = "(16)"
+        '
+        'ComboBox16
+        '
+        Me.ComboBox16.FormattingEnabled = True
+        Me.ComboBox16.Location = New System.Drawing.Point(179, 233)
+        Me.ComboBox16.Name = "ComboBox16"
+        Me.ComboBox16.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox16.TabIndex = 1119
+        Me.ComboBox16.Text = "F5"
+        '
+        'Label17
+        '
+        Me.Label17.AutoSize = True
+        Me.Label17.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label17.Location = New System.Drawing.Point(26, 269)
+        Me.Label17.Name = "Label17"
+        Me.Label17.Size = New System.Drawing.Size(38, 16)
+        Me.Label17.TabIndex = 1118
+        Me.Label17.Text = "(17)"
+        '
+        'ComboBox17
+        '
+        Me.ComboBox17.FormattingEnabled = True
+        Me.ComboBox17.Location = New System.Drawing.Point(28, 288)
+        Me.ComboBox17.Name = "ComboBox17"
+        Me.ComboBox17.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox17.TabIndex = 1117
+        Me.ComboBox17.Text = "F6"
+        '
+        'Label18
+        '
+        Me.Label18.AutoSize = True
+        Me.Label18.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label18.Location = New System.Drawing.Point(77, 269)
+        Me.Label18.Name = "Label18"
+        Me.Label18.Size = New System.Drawing.Size(38, 16)
+        Me.Label18.TabIndex = 1116
+        Me.Label18.Text = "(18)"
+        '
+        'ComboBox18
+        '
+        Me.ComboBox18.FormattingEnabled = True
+        Me.ComboBox18.Location = New System.Drawing.Point(79, 288)
+        Me.ComboBox18.Name = "ComboBox18"
+        Me.ComboBox18.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox18.TabIndex = 1115
+        Me.ComboBox18.Text = "F6"
+        '
+        'Label19
+        '
+        Me.Label19.AutoSize = True
+        Me.Label19.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label19.Location = New System.Drawing.Point(128, 269)
+        Me.Label19.Name = "Label19"
+        Me.Label19.Size = New System.Drawing.Size(38, 16)
+        Me.Label19.TabIndex = 1114
+        Me.Label19.Text = "(19)"
+        '
+        'ComboBox19
+        '
+        Me.ComboBox19.FormattingEnabled = True
+        Me.ComboBox19.Location = New System.Drawing.Point(130, 288)
+        Me.ComboBox19.Name = "ComboBox19"
+        Me.ComboBox19.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox19.TabIndex = 1113
+        Me.ComboBox19.Text = "F6"
+        '
+        'Label20
+        '
+        Me.Label20.AutoSize = True
+        Me.Label20.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label20.Location = New System.Drawing.Point(177, 269)
+        Me.Label20.Name = "Label20"
+        Me.Label20.Size = New System.Drawing.Size(38, 16)
+        Me.Label20.TabIndex = 1112
+        Me.Label20.Text = "(20)"
+        '
+        'ComboBox20
+        '
+        Me.ComboBox20.FormattingEnabled = True
+        Me.ComboBox20.Location = New System.Drawing.Point(179, 288)
+        Me.ComboBox20.Name = "ComboBox20"
+        Me.ComboBox20.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox20.TabIndex = 1111
+        Me.ComboBox20.Text = "F6"
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = True
+        Me.Label11.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label11.Location = New System.Drawing.Point(128, 158)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(38, 16)
+        Me.Label11.TabIndex = 1110
+        Me.Label11.Text = "(11)"
+        '
+        'ComboBox11
+        '
+        Me.ComboBox11.FormattingEnabled = True
+        Me.ComboBox11.Location = New System.Drawing.Point(130, 177)
+        Me.ComboBox11.Name = "ComboBox11"
+        Me.ComboBox11.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox11.TabIndex = 1109
+        Me.ComboBox11.Text = "F4"
+        '
+        'Label12
+        '
+        Me.Label12.AutoSize = True
+        Me.Label12.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label12.Location = New System.Drawing.Point(177, 158)
+        Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(38, 16)
+        Me.Label12.TabIndex = 1108
+        Me.Label12.Text = "(12)"
+        '
+        'ComboBox12
+        '
+        Me.ComboBox12.FormattingEnabled = True
+        Me.ComboBox12.Location = New System.Drawing.Point(179, 177)
+        Me.ComboBox12.Name = "ComboBox12"
+        Me.ComboBox12.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox12.TabIndex = 1107
+        Me.ComboBox12.Text = "F4"
+        '
+        'Label13
+        '
+        Me.Label13.AutoSize = True
+        Me.Label13.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label13.Location = New System.Drawing.Point(26, 214)
+        Me.Label13.Name = "Label13"
+        Me.Label13.Size = New System.Drawing.Size(38, 16)
+        Me.Label13.TabIndex = 1106
+        Me.Label13.Text = "(13)"
+        '
+        'ComboBox13
+        '
+        Me.ComboBox13.FormattingEnabled = True
+        Me.ComboBox13.Location = New System.Drawing.Point(28, 233)
+        Me.ComboBox13.Name = "ComboBox13"
+        Me.ComboBox13.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox13.TabIndex = 1105
+        Me.ComboBox13.Text = "F5"
+        '
+        'Label14
+        '
+        Me.Label14.AutoSize = True
+        Me.Label14.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label14.Location = New System.Drawing.Point(77, 214)
+        Me.Label14.Name = "Label14"
+        Me.Label14.Size = New System.Drawing.Size(38, 16)
+        Me.Label14.TabIndex = 1104
+        Me.Label14.Text = "(14)"
+        '
+        'ComboBox14
+        '
+        Me.ComboBox14.FormattingEnabled = True
+        Me.ComboBox14.Location = New System.Drawing.Point(79, 233)
+        Me.ComboBox14.Name = "ComboBox14"
+        Me.ComboBox14.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox14.TabIndex = 1103
+        Me.ComboBox14.Text = "F5"
+        '
+        'Label15
+        '
+        Me.Label15.AutoSize = True
+        Me.Label15.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label15.Location = New System.Drawing.Point(127, 214)
+        Me.Label15.Name = "Label15"
+        Me.Label15.Size = New System.Drawing.Size(38, 16)
+        Me.Label15.TabIndex = 1102
+        Me.Label15.Text = "(15)"
+        '
+        'ComboBox15
+        '
+        Me.ComboBox15.FormattingEnabled = True
+        Me.ComboBox15.Location = New System.Drawing.Point(129, 233)
+        Me.ComboBox15.Name = "ComboBox15"
+        Me.ComboBox15.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox15.TabIndex = 1101
+        Me.ComboBox15.Text = "F5"
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label10.Location = New System.Drawing.Point(77, 158)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(38, 16)
+        Me.Label10.TabIndex = 1100
+        Me.Label10.Text = "(10)"
+        '
+        'ComboBox10
+        '
+        Me.ComboBox10.FormattingEnabled = True
+        Me.ComboBox10.Location = New System.Drawing.Point(79, 177)
+        Me.ComboBox10.Name = "ComboBox10"
+        Me.ComboBox10.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox10.TabIndex = 1099
+        Me.ComboBox10.Text = "F4"
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = True
+        Me.Label9.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label9.Location = New System.Drawing.Point(27, 158)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(29, 16)
+        Me.Label9.TabIndex = 1098
+        Me.Label9.Text = "(9)"
+        '
+        'ComboBox9
+        '
+        Me.ComboBox9.FormattingEnabled = True
+        Me.ComboBox9.Location = New System.Drawing.Point(29, 177)
+        Me.ComboBox9.Name = "ComboBox9"
+        Me.ComboBox9.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox9.TabIndex = 1097
+        Me.ComboBox9.Text = "F4"
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label8.Location = New System.Drawing.Point(178, 108)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(29, 16)
+        Me.Label8.TabIndex = 1096
+        Me.Label8.Text = "(8)"
+        '
+        'ComboBox8
+        '
+        Me.ComboBox8.FormattingEnabled = True
+        Me.ComboBox8.Location = New System.Drawing.Point(180, 127)
+        Me.ComboBox8.Name = "ComboBox8"
+        Me.ComboBox8.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox8.TabIndex = 1095
+        Me.ComboBox8.Text = "F3"
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = True
+        Me.Label7.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label7.Location = New System.Drawing.Point(127, 108)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(29, 16)
+        Me.Label7.TabIndex = 1094
+        Me.Label7.Text = "(7)"
+        '
+        'ComboBox7
+        '
+        Me.ComboBox7.FormattingEnabled = True
+        Me.ComboBox7.Location = New System.Drawing.Point(129, 127)
+        Me.ComboBox7.Name = "ComboBox7"
+        Me.ComboBox7.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox7.TabIndex = 1093
+        Me.ComboBox7.Text = "F3"
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label4.Location = New System.Drawing.Point(178, 56)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(29, 16)
+        Me.Label4.TabIndex = 1092
+        Me.Label4.Text = "(4)"
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label5.Location = New System.Drawing.Point(25, 108)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(29, 16)
+        Me.Label5.TabIndex = 1091
+        Me.Label5.Text = "(5)"
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label6.Location = New System.Drawing.Point(77, 108)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(29, 16)
+        Me.Label6.TabIndex = 1090
+        Me.Label6.Text = "(6)"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label3.Location = New System.Drawing.Point(127, 56)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(29, 16)
+        Me.Label3.TabIndex = 1089
+        Me.Label3.Text = "(3)"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label2.Location = New System.Drawing.Point(76, 56)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(29, 16)
+        Me.Label2.TabIndex = 1088
+        Me.Label2.Text = "(2)"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label1.Location = New System.Drawing.Point(26, 56)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(29, 16)
+        Me.Label1.TabIndex = 1087
+        Me.Label1.Text = "(1)"
+        '
+        'ComboBox6
+        '
+        Me.ComboBox6.FormattingEnabled = True
+        Me.ComboBox6.Location = New System.Drawing.Point(79, 127)
+        Me.ComboBox6.Name = "ComboBox6"
+        Me.ComboBox6.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox6.TabIndex = 1086
+        Me.ComboBox6.Text = "F3"
+        '
+        'ComboBox5
+        '
+        Me.ComboBox5.FormattingEnabled = True
+        Me.ComboBox5.Location = New System.Drawing.Point(28, 127)
+        Me.ComboBox5.Name = "ComboBox5"
+        Me.ComboBox5.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox5.TabIndex = 1085
+        Me.ComboBox5.Text = "F3"
+        '
+        'ComboBox4
+        '
+        Me.ComboBox4.FormattingEnabled = True
+        Me.ComboBox4.Location = New System.Drawing.Point(181, 74)
+        Me.ComboBox4.Name = "ComboBox4"
+        Me.ComboBox4.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox4.TabIndex = 1084
+        Me.ComboBox4.Text = "F2"
+        '
+        'ComboBox3
+        '
+        Me.ComboBox3.FormattingEnabled = True
+        Me.ComboBox3.Location = New System.Drawing.Point(130, 74)
+        Me.ComboBox3.Name = "ComboBox3"
+        Me.ComboBox3.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox3.TabIndex = 1083
+        Me.ComboBox3.Text = "F2"
+        '
+        'ComboBox2
+        '
+        Me.ComboBox2.FormattingEnabled = True
+        Me.ComboBox2.Location = New System.Drawing.Point(79, 74)
+        Me.ComboBox2.Name = "ComboBox2"
+        Me.ComboBox2.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox2.TabIndex = 1082
+        Me.ComboBox2.Text = "F2"
+        '
+        'ComboBox1
+        '
+        Me.ComboBox1.FormattingEnabled = True
+        Me.ComboBox1.Items.AddRange(New Object() {"A1", "A2", "A3", "A4", "A6", "A7", "B1", "B2", "B3", "B5", "B6", "B7", "B8", "C1", "C2", "C3", "C6", "D1", "D2", "D3", "D4", "D5", "D6", "E1", "E2", "E3", "E4", "E5", "E6"})
+        Me.ComboBox1.Location = New System.Drawing.Point(28, 74)
+        Me.ComboBox1.Name = "ComboBox1"
+        Me.ComboBox1.Size = New System.Drawing.Size(45, 20)
+        Me.ComboBox1.TabIndex = 1081
+        Me.ComboBox1.Text = "F2"
+        '
+        'Form65
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(415, 417)
+        Me.Controls.Add(Me.Button10)
+        Me.Controls.Add(Me.ComboBox39)
+        Me.Controls.Add(Me.ComboBox38)
+        Me.Controls.Add(Me.ComboBox37)
+        Me.Controls.Add(Me.Button9)
+        Me.Controls.Add(Me.Button8)
+        Me.Controls.Add(Me.Button5)
+        Me.Controls.Add(Me.Button4)
+        Me.Controls.Add(Me.Button3)
+        Me.Controls.Add(Me.ComboBox34)
+        Me.Controls.Add(Me.ComboBox33)
+        Me.Controls.Add(Me.ComboBox32)
+        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.ComboBox31)
+        Me.Controls.Add(Me.RadioButton2)
+        Me.Controls.Add(Me.RadioButton1)
+        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.Label31)
+        Me.Controls.Add(Me.Label16)
+        Me.Controls.Add(Me.ComboBox16)
+        Me.Controls.Add(Me.Label17)
+        Me.Controls.Add(Me.ComboBox17)
+        Me.Controls.Add(Me.Label18)
+        Me.Controls.Add(Me.ComboBox18)
+        Me.Controls.Add(Me.Label19)
+        Me.Controls.Add(Me.ComboBox19)
+        Me.Controls.Add(Me.Label20)
+        Me.Controls.Add(Me.ComboBox20)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.ComboBox11)
+        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.ComboBox12)
+        Me.Controls.Add(Me.Label13)
+        Me.Controls.Add(Me.ComboBox13)
+        Me.Controls.Add(Me.Label14)
+        Me.Controls.Add(Me.ComboBox14)
+        Me.Controls.Add(Me.Label15)
+        Me.Controls.Add(Me.ComboBox15)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.ComboBox10)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.ComboBox9)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.ComboBox8)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.ComboBox7)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.ComboBox6)
+        Me.Controls.Add(Me.ComboBox5)
+        Me.Controls.Add(Me.ComboBox4)
+        Me.Controls.Add(Me.ComboBox3)
+        Me.Controls.Add(Me.ComboBox2)
+        Me.Controls.Add(Me.ComboBox1)
+        Me.Name = "Form65"
+        Me.Text = "Form65"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+    Friend WithEvents Button10 As Button
+    Friend WithEvents ComboBox39 As ComboBox
+    Friend WithEvents ComboBox38 As ComboBox
+    Friend WithEvents ComboBox37 As ComboBox
+    Friend WithEvents Button9 As Button
+    Friend WithEvents Button8 As Button
+    Friend WithEvents Button5 As Button
+    Friend WithEvents Button4 As Button
+    Friend WithEvents Button3 As Button
+    Friend WithEvents ComboBox34 As ComboBox
+    Friend WithEvents ComboBox33 As ComboBox
+    Friend WithEvents ComboBox32 As ComboBox
+    Friend WithEvents Button2 As Button
+    Friend WithEvents ComboBox31 As ComboBox
+    Friend WithEvents RadioButton2 As RadioButton
+    Friend WithEvents RadioButton1 As RadioButton
+    Friend WithEvents Button1 As Button
+    Friend WithEvents Label31 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents ComboBox16 As ComboBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents ComboBox17 As ComboBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents ComboBox18 As ComboBox
+    Friend WithEvents Label19 As Label
+    Friend WithEvents ComboBox19 As ComboBox
+    Friend WithEvents Label20 As Label
+    Friend WithEvents ComboBox20 As ComboBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents ComboBox11 As ComboBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents ComboBox12 As ComboBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents ComboBox13 As ComboBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents ComboBox14 As ComboBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents ComboBox15 As ComboBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents ComboBox10 As ComboBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents ComboBox9 As ComboBox
+    Friend WithEvents Label8 As Label
+    Friend WithEvents ComboBox8 As ComboBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents ComboBox7 As ComboBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents ComboBox6 As ComboBox
+    Friend WithEvents ComboBox5 As ComboBox
+    Friend WithEvents ComboBox4 As ComboBox
+    Friend WithEvents ComboBox3 As ComboBox
+    Friend WithEvents ComboBox2 As ComboBox
+    Friend WithEvents ComboBox1 As ComboBox
+End Class
