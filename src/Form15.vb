@@ -21,11 +21,11 @@ Public Class Form15
     Public g4can1 As New Bitmap(600, 50)
     Private g4c1 As Graphics = Graphics.FromImage(g4can1)
 
-    Dim img As New Bitmap(1300, 600)
+    Public img As New Bitmap(1300, 600)
     Private g As Graphics = Graphics.FromImage(img)
     Dim img2 As New Bitmap(600, 600)
     Private g2 As Graphics = Graphics.FromImage(img2)
-    Dim img3 As New Bitmap(230, 600)
+    Public img3 As New Bitmap(230, 600)
     Private g3 As Graphics = Graphics.FromImage(img3)
     Dim img4 As New Bitmap(600, 600)
     Private g4 As Graphics = Graphics.FromImage(img4)
@@ -136,7 +136,7 @@ Public Class Form15
         ' as many spaces, so st never runs out before the loop ends. The trailing spaces are drawn
         ' as blanks. An empty or Nothing st draws nothing, because Len returns 0.
         For ib As Integer = 1 To Len(st)
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, ib) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 ' Lowercase letters use the italic Times font, raised 4 px to line up with the
                 ' Mincho text. "m" and "w" advance 22 px instead of 15 because they are wider.
                 g.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + xpl, yy - 6 + 2)
@@ -533,7 +533,7 @@ Public Class Form15
         rei2 = 0
 
         For ib As Integer = 1 To Len(st)
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, ib) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + xpl, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     xpl = xpl + 22
@@ -1041,7 +1041,7 @@ Public Class Form15
                 aa = daij + kotaj
 
                 For bang = 1 To monnum - 1
-                    If aa = mondai(bang) Then
+                    If aa = mondai(bang) And aa <> "" Then
                         lopf = True
                     End If
                 Next
