@@ -7,11 +7,11 @@ Public Class Form25
     Dim gc1 As Graphics = Graphics.FromImage(kotacan1)
     Public g4can1 As New Bitmap(600, 50)
     Dim g4c1 As Graphics = Graphics.FromImage(g4can1)
-    Private img As New Bitmap(1300, 600)
+    Public img As New Bitmap(1300, 600)
     Private g As Graphics = Graphics.FromImage(img)
     Private img2 As New Bitmap(600, 600)
     Private g2 As Graphics = Graphics.FromImage(img2)
-    Private img3 As New Bitmap(230, 600)
+    Public img3 As New Bitmap(230, 600)
     Private g3 As Graphics = Graphics.FromImage(img3)
     Private img4 As New Bitmap(600, 600)
     Private g4 As Graphics = Graphics.FromImage(img4)
@@ -643,9 +643,9 @@ Public Class Form25
         For i = 1 To t
             num = num + 1
             ' A slot is regenerated while its two equations joined together equal any of mondai(1)
-            ' to mondai(19). Every code read here must be one that kensaku handles: an unhandled
-            ' code gives two empty strings, and those equal the cleared entries, so the loop keeps
-            ' repeating.
+            ' to mondai(19). An unhandled code, or an empty slot, gives two empty strings; an empty
+            ' key never counts as a duplicate, so that slot is stored empty instead of being
+            ' retried.
             Do
                 d1 = ""
                 d2 = ""
@@ -798,7 +798,7 @@ Public Class Form25
                 End Select
                 d5 = d1 + d2
                 For ii = 1 To t - 1
-                    If d5 = mondai(ii) Then
+                    If d5 = mondai(ii) And d5 <> "" Then
                         hantei = True
                     End If
                 Next

@@ -12,11 +12,11 @@ Public Class Form35
     ''' <summary>
     ''' gyou2 draws onto g (img, 1300×600) and gyou23 draws onto g3 (img3, 230×600).
     ''' </summary>
-    Dim img As New Bitmap(1300, 600)
+    Public img As New Bitmap(1300, 600)
     Dim g As Graphics = Graphics.FromImage(img)
     Dim img2 As New Bitmap(600, 600)
     Dim g2 As Graphics = Graphics.FromImage(img2)
-    Dim img3 As New Bitmap(230, 600)
+    Public img3 As New Bitmap(230, 600)
     Dim g3 As Graphics = Graphics.FromImage(img3)
     Dim img4 As New Bitmap(600, 600)
     Dim g4 As Graphics = Graphics.FromImage(img4)

@@ -44,11 +44,11 @@ Public Class Form45
     ''' <summary>
     ''' gyou2 draws into img through g, and gyou23 into img3 through g3.
     ''' </summary>
-    Private img As Bitmap = New Bitmap(1300, 600)
+    Public img As Bitmap = New Bitmap(1300, 600)
     Private g As Graphics = Graphics.FromImage(img)
     Private img2 As Bitmap = New Bitmap(600, 600)
     Private g2 As Graphics = Graphics.FromImage(img2)
-    Private img3 As Bitmap = New Bitmap(230, 600)
+    Public img3 As Bitmap = New Bitmap(230, 600)
     Private g3 As Graphics = Graphics.FromImage(img3)
     Private img4 As Bitmap = New Bitmap(600, 600)
     Private g4 As Graphics = Graphics.FromImage(img4)
@@ -1022,7 +1022,7 @@ Public Class Form45
             End Select
             day12 = kota1 & dai1
             For jj = 1 To ss1 - 1
-                If day12 = mondai(jj) Then
+                If day12 = mondai(jj) And day12 <> "" Then
                     day3 = True
 
                 End If

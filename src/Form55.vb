@@ -12,11 +12,11 @@ Public Class Form55
     ''' <summary>
     ''' img (1300x600) is the surface gyou2 draws on, and img3 (230x600) is the one gyou23 draws on.
     ''' </summary>
-    Dim img As New Bitmap(1300, 600)
+    Public img As New Bitmap(1300, 600)
     Dim g As Graphics = Graphics.FromImage(img)
     Dim img2 As New Bitmap(600, 600)
     Dim g2 As Graphics = Graphics.FromImage(img2)
-    Dim img3 As New Bitmap(230, 600)
+    Public img3 As New Bitmap(230, 600)
     Dim g3 As Graphics = Graphics.FromImage(img3)
     Dim img4 As New Bitmap(600, 600)
     Dim g4 As Graphics = Graphics.FromImage(img4)
@@ -892,7 +892,7 @@ Public Class Form55
                 ' including slots still blank from the clearing above.
                 For j As Integer = 1 To monn - 1
 
-                    If stud = mondai(j) Then
+                    If stud = mondai(j) And stud <> "" Then
                         kensh = True
 
                     End If

@@ -8,11 +8,11 @@ Public Class Form65
     Dim gc1 As Graphics = Graphics.FromImage(kotacan1)
     Public g4can1 As Bitmap = New Bitmap(600, 50)
     Dim g4c1 As Graphics = Graphics.FromImage(g4can1)
-    Dim img As Bitmap = New Bitmap(1300, 600)
+    Public img As Bitmap = New Bitmap(1300, 600)
     Dim g As Graphics = Graphics.FromImage(img)
     Dim img2 As Bitmap = New Bitmap(600, 600)
     Dim g2 As Graphics = Graphics.FromImage(img2)
-    Dim img3 As Bitmap = New Bitmap(230, 600)
+    Public img3 As Bitmap = New Bitmap(230, 600)
     Dim g3 As Graphics = Graphics.FromImage(img3)
     Dim img4 As Bitmap = New Bitmap(600, 600)
     Dim g4 As Graphics = Graphics.FromImage(img4)
@@ -1066,11 +1066,11 @@ Public Class Form65
                 kkk = ans & mbb
                 ' Draws this slot again while ans & mbb equals any of mondai(1) to mondai(19),
                 ' calling the generator once more on each pass. An empty result, from an empty box
-                ' or a name kensaku does not list, equals the entries not yet filled, so the loop
-                ' would not end. Every slot needs a listed type.
+                ' or a name kensaku does not list, never counts as a duplicate, so that slot is
+                ' stored empty.
                 For i = 1 To ma - 1
 
-                    If kkk = mondai(i) Then
+                    If kkk = mondai(i) And kkk <> "" Then
                         can = True
                     End If
                 Next

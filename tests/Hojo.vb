@@ -61,6 +61,18 @@ Module Hojo
     End Sub
 
     ''' <summary>
+    ''' The notation of one equation: "B" the x term alone on the left, "C" brackets, "D" a
+    ''' fraction, "E" a decimal point, "A" none of these.
+    ''' </summary>
+    Function hyoki(ByVal shiki As String) As String
+        If Regex.IsMatch(shiki, "^-?\d*x=") Then Return "B"
+        If shiki.Contains("(") Then Return "C"
+        If shiki.Contains("#") Then Return "D"
+        If shiki.Contains(".") Then Return "E"
+        Return "A"
+    End Function
+
+    ''' <summary>
     ''' Counts the pixels of bmp inside r that are not white.
     ''' </summary>
     Function sumi(ByVal bmp As Bitmap, ByVal r As Rectangle) As Integer

@@ -23,7 +23,7 @@ Public Class SeriesATests
             For nan As Integer = 1 To 7
                 Dim r As String() = f.kensaku("A" & nan)
                 tokeru(r(0), r(1), r(2), r(3))
-                Assert.Matches("^[-+0-9xy=]+$", r(0) & r(1))
+                Assert.Equal({"A", "A"}, {hyoki(r(0)), hyoki(r(1))})
                 Dim k1 As Double() = keisu(r(0))
                 Dim k2 As Double() = keisu(r(1))
                 Assert.NotEqual(0.0, k1(0) * k2(1) - k2(0) * k1(1))

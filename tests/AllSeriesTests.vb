@@ -1,0 +1,65 @@
+Imports System.Threading
+
+''' <summary>
+''' Form25 … Form65 and the parts they join: the generators of series B–F and their sheets.
+''' </summary>
+Public Class AllSeriesTests
+    Private Shared Function waku(ByVal f As Form, ByVal n As Integer) As ComboBox
+        Return CType(f.Controls.Find("ComboBox" & n, True)(0), ComboBox)
+    End Function
+
+    <Fact>
+    Public Sub KensakuSolvesEveryCodeInItsSeriesNotation()
+        Dim f As Form65 = My.MyProject.Forms.Form65
+        For kai As Integer = 1 To 20
+            For Each kei As String In {"A", "B", "C", "D", "E", "F"}
+                For nan As Integer = 1 To 7
+                    Dim r As String() = f.kensaku(kei & nan)
+                    tokeru(r(0), r(1), r(2), r(3))
+                    Dim k1 As Double() = keisu(r(0))
+                    Dim k2 As Double() = keisu(r(1))
+                    Assert.NotEqual(0.0, k1(0) * k2(1) - k2(0) * k1(1))
+                    Dim h1 As String = hyoki(r(0))
+                    Dim h2 As String = hyoki(r(1))
+                    If kei = "F" Then
+                        Assert.NotEqual(h1, h2)
+                        Assert.Contains(h1, "BCDE")
+                        Assert.Contains(h2, "BCDE")
+                    Else
+                        Assert.Equal({kei, kei}, {h1, h2})
+                    End If
+                Next
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Mon1OfEveryFormLeavesAnEmptySlotEmpty()
+        With My.MyProject.Forms
+            For Each f As Object In {.Form25, .Form35, .Form45, .Form55, .Form65}
+                waku(f, 10).Text = ""
+                ' An empty slot once made the duplicate check loop for ever, so mon1 runs apart.
+                Dim t As New Thread(Sub() f.mon1()) With {.IsBackground = True}
+                t.Start()
+                Assert.True(t.Join(60000), f.Name & ": mon1 did not return")
+                Assert.Equal({"", "", "", ""}, {f.mondai(10), f.mondai(40), f.monkotas(10), f.monkotas(40)})
+                tokeru(f.mondai(11), f.mondai(41), f.monkotas(11), f.monkotas(41))
+            Next
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub PrintingOnForm65ShowsBothSheets()
+        Dim f As Form65 = My.MyProject.Forms.Form65
+        f.Show()
+        For n As Integer = 1 To 20
+            waku(f, n).Text = "F" & ((n - 1) Mod 7 + 1)
+        Next
+        f.Button1.PerformClick()
+        For n As Integer = 1 To 20
+            tokeru(f.mondai(n), f.mondai(n + 30), f.monkotas(n), f.monkotas(n + 30))
+            Assert.True(sumi(My.MyProject.Forms.Form66.PictureBox1.Image, masu(n, 600)) > 0, "problem " & n)
+            Assert.True(sumi(My.MyProject.Forms.Form67.PictureBox1.Image, masu(n, 230)) > 0, "answer " & n)
+        Next
+    End Sub
+End Class
