@@ -1,6 +1,3 @@
-Imports System.Drawing.Imaging
-Imports System.Drawing.Printing
-
 ''' <summary>
 ''' A printed sheet: the 20 problems of a selection form (moto) or their answers, drawn on Load
 ''' with moto's own gyou2 / gyou23 onto its canvas. moto is late bound, so every member read from
@@ -12,7 +9,7 @@ Public Class Insatu
 
     Friend WithEvents PictureBox1 As New PictureBox
     Friend WithEvents Button1 As New Button
-    Friend WithEvents PrintDocument1 As New PrintDocument
+    Friend WithEvents PrintDocument1 As New Printing.PrintDocument
 
     Private moto As Object
     Private futo As Boolean
@@ -42,7 +39,7 @@ Public Class Insatu
         Dim x, y, w As Integer
         ' White is left out of each copy, so that the second copy of a 太字 cell adds to the first
         ' instead of covering it.
-        Dim shiro As New ImageAttributes
+        Dim shiro As New Imaging.ImageAttributes
         shiro.SetColorKey(Color.White, Color.White)
 
         gc.Clear(Color.White)
@@ -91,7 +88,7 @@ Public Class Insatu
     ''' <summary>
     ''' The page is scaled into the margins with its aspect kept.
     ''' </summary>
-    Private Sub PrintDocument1_PrintPage(sender As Object, e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
+    Private Sub PrintDocument1_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim pic As Image = PictureBox1.Image
         Dim r As Rectangle = e.MarginBounds
         Dim s As Double = Math.Min(r.Width / pic.Width, r.Height / pic.Height)

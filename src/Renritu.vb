@@ -1,5 +1,3 @@
-Imports System.Globalization
-
 ''' <summary>
 ''' The generator behind Form11 … Form61. It is a Form only so that the selection forms can reach
 ''' each generator through its default instance; it is never shown. sakusei draws one system of two
@@ -119,7 +117,7 @@ Public Class Renritu
         Dim w As Integer = Math.Abs(n)
 
         If d = 10 Then
-            su = (w / 10D).ToString(CultureInfo.InvariantCulture)
+            su = (w / 10D).ToString(Globalization.CultureInfo.InvariantCulture)
         Else
             Dim m As Integer = d
             Dim r As Integer = w

@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Form25 … Form65 and the parts they join: the generators of series B–F and their sheets.
 ''' </summary>

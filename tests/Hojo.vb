@@ -1,8 +1,3 @@
-Imports System.Drawing.Imaging
-Imports System.Globalization
-Imports System.Runtime.InteropServices
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' What the tests read back from the program's output: equations in gyou2's markup and ink on a
 ''' page.

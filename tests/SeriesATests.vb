@@ -1,7 +1,3 @@
-Imports System.Drawing.Printing
-Imports System.IO
-Imports System.Threading
-
 ''' <summary>
 ''' Form15 and the parts it joins: Form11 (series A), Form16 and Form17, through the default
 ''' instances the program itself uses.
