@@ -108,8 +108,10 @@ Public Class SeriesATests
         Next
         Dim hoso As Integer = sumi(mon, New Rectangle(0, 0, 1300, 1935))
 
+        ' The same problems again in 太字, reopened as Button1 does but without drawing new ones.
         f.RadioButton1.Checked = True
-        f.Button1.PerformClick()
+        My.MyProject.Forms.Form16.Close()
+        My.MyProject.Forms.Form16.Show()
         Dim futo As Integer = sumi(My.MyProject.Forms.Form16.PictureBox1.Image, New Rectangle(0, 0, 1300, 1935))
         Assert.True(futo > hoso * 1.1, futo & " " & hoso)
 
