@@ -1,34 +1,77 @@
 ''' <summary>
-''' Form25 … Form65 and the parts they join: the generators of series B–F and their sheets.
+''' The start, and the six selection forms with the parts they join: the generators of series
+''' A–F and their sheets.
 ''' </summary>
 Public Class AllSeriesTests
     Private Shared Function waku(ByVal f As Form, ByVal n As Integer) As ComboBox
         Return CType(f.Controls.Find("ComboBox" & n, True)(0), ComboBox)
     End Function
 
+    ''' <summary>
+    ''' Runs Module1.Main with args and returns the name of the form it showed, closed from its own
+    ''' Shown event so that Main returns. Each selection form starts anew, so that it is shown.
+    ''' </summary>
+    Private Shared Function hajime(ByVal args As String()) As String
+        Dim mieta As String = ""
+        Dim shimau As EventHandler = Sub(s, e)
+                                         mieta = s.Name
+                                         s.Close()
+                                     End Sub
+        With My.MyProject.Forms
+            For Each f As Form In {.Form15, .Form25, .Form35, .Form45, .Form55, .Form65}
+                f.Dispose()
+            Next
+            Dim kata As Form() = {.Form15, .Form25, .Form35, .Form45, .Form55, .Form65}
+            For Each f As Form In kata
+                AddHandler f.Shown, shimau
+            Next
+            Module1.Main(args)
+            For Each f As Form In kata
+                RemoveHandler f.Shown, shimau
+            Next
+        End With
+        Return mieta
+    End Function
+
+    <Fact>
+    Public Sub StartRunsTheFormItsArgumentNames()
+        Assert.Equal("Form25", hajime({"25"}))
+        Assert.Equal("Form65", hajime({}))
+    End Sub
+
     <Fact>
     Public Sub KensakuSolvesEveryCodeInItsSeriesNotation()
-        Dim f As Form65 = My.MyProject.Forms.Form65
-        For kai As Integer = 1 To 20
-            For Each kei As String In {"A", "B", "C", "D", "E", "F"}
+        Dim yotei As New List(Of String)
+        With My.MyProject.Forms
+            For Each f As Object In {.Form15, .Form25, .Form35, .Form45, .Form55, .Form65}
+                ' Each form offers the series of the one before it and one more, seven codes a series.
                 For nan As Integer = 1 To 7
-                    Dim r As String() = f.kensaku(kei & nan)
-                    tokeru(r(0), r(1), r(2), r(3))
-                    Dim k1 As Double() = keisu(r(0))
-                    Dim k2 As Double() = keisu(r(1))
-                    Assert.NotEqual(0.0, k1(0) * k2(1) - k2(0) * k1(1))
-                    Dim h1 As String = hyoki(r(0))
-                    Dim h2 As String = hyoki(r(1))
-                    If kei = "F" Then
-                        Assert.NotEqual(h1, h2)
-                        Assert.Contains(h1, "BCDE")
-                        Assert.Contains(h2, "BCDE")
-                    Else
-                        Assert.Equal({kei, kei}, {h1, h2})
-                    End If
+                    yotei.Add("ABCDEF"(yotei.Count \ 7) & nan)
+                Next
+                f.Show()
+                Dim mado As String() = waku(f, 1).Items.Cast(Of String)().ToArray()
+                Assert.Equal(yotei.OrderBy(Function(c) c), mado.OrderBy(Function(c) c))
+                For kai As Integer = 1 To 20
+                    For Each c As String In mado
+                        Dim kei As String = c.Substring(0, 1)
+                        Dim r As String() = f.kensaku(c)
+                        tokeru(r(0), r(1), r(2), r(3))
+                        Dim k1 As Double() = keisu(r(0))
+                        Dim k2 As Double() = keisu(r(1))
+                        Assert.NotEqual(0.0, k1(0) * k2(1) - k2(0) * k1(1))
+                        Dim h1 As String = hyoki(r(0))
+                        Dim h2 As String = hyoki(r(1))
+                        If kei = "F" Then
+                            Assert.NotEqual(h1, h2)
+                            Assert.Contains(h1, "BCDE")
+                            Assert.Contains(h2, "BCDE")
+                        Else
+                            Assert.Equal({kei, kei}, {h1, h2})
+                        End If
+                    Next
                 Next
             Next
-        Next
+        End With
     End Sub
 
     <Fact>

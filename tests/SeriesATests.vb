@@ -14,18 +14,12 @@ Public Class SeriesATests
     End Function
 
     <Fact>
-    Public Sub KensakuSolvesEveryTypeOfSeriesA()
+    Public Sub KensakuDrawsTypes1And2AndNothingForOtherCodes()
         For kai As Integer = 1 To 30
-            For nan As Integer = 1 To 7
-                Dim r As String() = f.kensaku("A" & nan)
-                tokeru(r(0), r(1), r(2), r(3))
-                Assert.Equal({"A", "A"}, {hyoki(r(0)), hyoki(r(1))})
-                Dim k1 As Double() = keisu(r(0))
-                Dim k2 As Double() = keisu(r(1))
-                Assert.NotEqual(0.0, k1(0) * k2(1) - k2(0) * k1(1))
-                If nan = 1 Then Assert.Equal(k1(0), k2(0))
-                If nan = 2 Then Assert.Equal(-k1(1), k2(1))
-            Next
+            Dim r1 As String() = f.kensaku("A1")
+            Assert.Equal(keisu(r1(0))(0), keisu(r1(1))(0))
+            Dim r2 As String() = f.kensaku("A2")
+            Assert.Equal(-keisu(r2(0))(1), keisu(r2(1))(1))
         Next
         Assert.Equal({"", "", "", "", Nothing}, f.kensaku("B1"))
     End Sub
