@@ -60,34 +60,58 @@ Public Class SeriesATests
         Next
     End Sub
 
-    <Fact>
-    Public Sub SavedPicksLoadBack()
+    ''' <summary>
+    ''' Runs shigoto in a new temporary folder that holds datar11, as the folder the program was
+    ''' started from.
+    ''' </summary>
+    Private Sub datar11(ByVal shigoto As Action(Of String))
         Dim moto As String = Environment.CurrentDirectory
         Dim tmp As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(Path.Combine(tmp, "datar11"))
         Environment.CurrentDirectory = tmp
         Try
-            Dim kumi As String = ""
-            For n As Integer = 1 To 20
-                waku(n).Text = "A" & (n Mod 7 + 1)
-                kumi &= waku(n).Text & ","
-            Next
-            f.ComboBox37.Text = "kumi1"
-            f.Button8.PerformClick()
-            Assert.Equal(kumi, File.ReadAllText(Path.Combine(tmp, "datar11", "kumi1"), Text.Encoding.GetEncoding("shift_jis")))
-
-            For n As Integer = 1 To 20
-                waku(n).Text = "A1"
-            Next
-            f.ComboBox38.Text = "kumi1"
-            f.Button9.PerformClick()
-            For n As Integer = 1 To 20
-                Assert.Equal("A" & (n Mod 7 + 1), waku(n).Text)
-            Next
+            shigoto(tmp)
         Finally
             Environment.CurrentDirectory = moto
             Directory.Delete(tmp, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedPicksLoadBack()
+        datar11(Sub(tmp)
+                    Dim kumi As String = ""
+                    For n As Integer = 1 To 20
+                        waku(n).Text = "A" & (n Mod 7 + 1)
+                        kumi &= waku(n).Text & ","
+                    Next
+                    f.ComboBox37.Text = "kumi1"
+                    f.Button8.PerformClick()
+                    Assert.Equal(kumi, File.ReadAllText(Path.Combine(tmp, "datar11", "kumi1"), Text.Encoding.GetEncoding("shift_jis")))
+
+                    For n As Integer = 1 To 20
+                        waku(n).Text = "A1"
+                    Next
+                    f.ComboBox38.Text = "kumi1"
+                    f.Button9.PerformClick()
+                    For n As Integer = 1 To 20
+                        Assert.Equal("A" & (n Mod 7 + 1), waku(n).Text)
+                    Next
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MouseMoveListsTheSavedFiles()
+        datar11(Sub(tmp)
+                    For Each namae As String In {"kumi1", "kumi2"}
+                        f.ComboBox37.Text = namae
+                        f.Button8.PerformClick()
+                    Next
+                    GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ComboBox37, {New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0)})
+                    For Each c As ComboBox In {f.ComboBox37, f.ComboBox38}
+                        Assert.Equal({"kumi1", "kumi2"}, c.Items.Cast(Of String)().OrderBy(Function(s) s))
+                    Next
+                End Sub)
     End Sub
 
     <Fact>
