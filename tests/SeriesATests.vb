@@ -115,6 +115,15 @@ Public Class SeriesATests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheFormClosesItsSheets()
+        f.Button1.PerformClick()
+        Dim shiito As Form() = {My.MyProject.Forms.Form16, My.MyProject.Forms.Form17}
+        f.Close()
+        Assert.True(shiito(0).IsDisposed, "Form16")
+        Assert.True(shiito(1).IsDisposed, "Form17")
+    End Sub
+
+    <Fact>
     Public Sub PrintingShowsBothSheetsAndPrintsAPage()
         f.RadioButton2.Checked = True
         f.Button1.PerformClick()
