@@ -862,8 +862,8 @@ Public Class Form15
         b = 0
         For ss = 1 To monnum
             b = b + 1
-            ' The slot's problem is drawn again while daij + kotaj matches any of mondai(1) to
-            ' mondai(19).
+            ' The slot's problem is drawn again while daij and kotaj match the two equations of
+            ' any of slots 1 to 19.
             Do
                 daij = ""
                 kotaj = ""
@@ -1041,7 +1041,7 @@ Public Class Form15
                 aa = daij + kotaj
 
                 For bang = 1 To monnum - 1
-                    If aa = mondai(bang) And aa <> "" Then
+                    If daij = mondai(bang) And kotaj = mondai(bang + 30) And aa <> "" Then
                         lopf = True
                     End If
                 Next

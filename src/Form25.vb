@@ -642,8 +642,8 @@ Public Class Form25
 
         For i = 1 To t
             num = num + 1
-            ' A slot is regenerated while its two equations joined together equal any of mondai(1)
-            ' to mondai(19). An unhandled code, or an empty slot, gives two empty strings; an empty
+            ' A slot is regenerated while its two equations equal those of any of slots 1 to 19.
+            ' An unhandled code, or an empty slot, gives two empty strings; an empty
             ' key never counts as a duplicate, so that slot is stored empty instead of being
             ' retried.
             Do
@@ -798,7 +798,7 @@ Public Class Form25
                 End Select
                 d5 = d1 + d2
                 For ii = 1 To t - 1
-                    If d5 = mondai(ii) And d5 <> "" Then
+                    If d1 = mondai(ii) And d2 = mondai(ii + 30) And d5 <> "" Then
                         hantei = True
                     End If
                 Next

@@ -789,7 +789,7 @@ Public Class Form35
     ''' <summary>
     ''' Fills the twenty slots from the codes chosen in ComboBox1-20. For each slot it asks kensaku
     ''' for a newly generated pair of equations with their answers, and asks again while the
-    ''' combined text equals an entry already stored.
+    ''' pair equals one already stored.
     ''' </summary>
     Sub mon1()
         Dim buf2, buf3 As Integer
@@ -957,14 +957,14 @@ Public Class Form35
                         monn3 = s(2)
                         monn4 = s(3)
                 End Select
-                ' The two equations joined together form the duplicate key. An empty key, which is
-                ' what an unknown code returns, never counts as a duplicate, so that slot is
-                ' stored empty instead of being retried.
+                ' A slot that repeats both equations of a stored slot is drawn again. An empty key,
+                ' which is what an unknown code returns, never counts as a duplicate, so that slot
+                ' is stored empty instead of being retried.
                 buf1 = monn1 & monn2
                 ' Indices 1-19 are scanned. Entries not yet filled in this run are empty and
                 ' cannot match a non-empty key.
                 For ss As Integer = 1 To buf3 - 1
-                    If buf1 = mondai(ss) And buf1 <> "" Then
+                    If monn1 = mondai(ss) And monn2 = mondai(ss + 30) And buf1 <> "" Then
                         kioks = True
                     End If
                 Next

@@ -1022,7 +1022,7 @@ Public Class Form45
             End Select
             day12 = kota1 & dai1
             For jj = 1 To ss1 - 1
-                If day12 = mondai(jj) And day12 <> "" Then
+                If kota1 = mondai(jj) And dai1 = mondai(jj + 30) And day12 <> "" Then
                     day3 = True
 
                 End If

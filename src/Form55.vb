@@ -892,7 +892,7 @@ Public Class Form55
                 ' including slots still blank from the clearing above.
                 For j As Integer = 1 To monn - 1
 
-                    If stud = mondai(j) And stud <> "" Then
+                    If aaa = mondai(j) And bbb = mondai(j + 30) And stud <> "" Then
                         kensh = True
 
                     End If

@@ -1064,13 +1064,13 @@ Public Class Form65
 
                 Dim kkk As String
                 kkk = ans & mbb
-                ' Draws this slot again while ans & mbb equals any of mondai(1) to mondai(19),
-                ' calling the generator once more on each pass. An empty result, from an empty box
-                ' or a name kensaku does not list, never counts as a duplicate, so that slot is
-                ' stored empty.
+                ' Draws this slot again while ans and mbb equal the two strings of any of slots 1
+                ' to 19, calling the generator once more on each pass. An empty result, from an
+                ' empty box or a name kensaku does not list, never counts as a duplicate, so that
+                ' slot is stored empty.
                 For i = 1 To ma - 1
 
-                    If kkk = mondai(i) And kkk <> "" Then
+                    If ans = mondai(i) And mbb = mondai(i + 30) And kkk <> "" Then
                         can = True
                     End If
                 Next

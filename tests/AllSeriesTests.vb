@@ -75,7 +75,7 @@ Public Class AllSeriesTests
     End Sub
 
     <Fact>
-    Public Sub Mon1OfEveryFormLeavesAnEmptySlotEmpty()
+    Public Sub Mon1OfEveryFormLeavesAnEmptySlotEmptyAndDrawsNoPairTwice()
         With My.MyProject.Forms
             For Each f As Object In {.Form25, .Form35, .Form45, .Form55, .Form65}
                 waku(f, 10).Text = ""
@@ -85,6 +85,20 @@ Public Class AllSeriesTests
                 Assert.True(t.Join(60000), f.Name & ": mon1 did not return")
                 Assert.Equal({"", "", "", ""}, {f.mondai(10), f.mondai(40), f.monkotas(10), f.monkotas(40)})
                 tokeru(f.mondai(11), f.mondai(41), f.monkotas(11), f.monkotas(41))
+            Next
+            ' Twenty A1 slots: about one run in sixty draws some pair twice, which mon1 must draw
+            ' again.
+            For Each f As Object In {.Form15, .Form25, .Form35, .Form45, .Form55, .Form65}
+                For n As Integer = 1 To 20
+                    waku(f, n).Text = "A1"
+                Next
+                For kai As Integer = 1 To 500
+                    f.mon1()
+                    Dim tsui As New HashSet(Of String)
+                    For n As Integer = 1 To 20
+                        Assert.True(tsui.Add(f.mondai(n) & "|" & f.mondai(n + 30)), f.Name & ": " & f.mondai(n))
+                    Next
+                Next
             Next
         End With
     End Sub
