@@ -244,7 +244,7 @@ Public Class Form15
                                                 g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
                                                 xpl = xpl + bu2.Length * 16
                                                 rei2 = rei2 + bu2.Length
-                                                g.DrawArc(pen1b, xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                                                     ' "Æ" stacks "+" over "-", 10 px apart, to form ±.
@@ -616,7 +616,7 @@ Public Class Form15
                                                 g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
                                                 xpl = xpl + bu2.Length * 16
                                                 rei2 = rei2 + bu2.Length
-                                                g3.DrawArc(pen1b, xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fnt, Brushes.Black, xx + xpl + 3, yy - 2)

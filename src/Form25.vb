@@ -185,7 +185,7 @@ Public Class Form25
                 g.DrawString(u1, fnt, Brushes.Black, xx + ct + 3, yy)
                 ct = ct + u1.Length * 16
                 ct1 = ct1 + u1.Length
-                g.DrawArc(pen1b, ct - u1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + ct - u1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 ' 'Æ' stacks '+' over '-' in one 17 px slot.
                 g.DrawString("+", fnt, Brushes.Black, xx + ct + 3, yy - 2)
@@ -456,7 +456,7 @@ Public Class Form25
                 g3.DrawString(u1, fnt, Brushes.Black, xx + ct + 3, yy)
                 ct = ct + u1.Length * 16
                 ct1 = ct1 + u1.Length
-                g3.DrawArc(pen1b, ct - u1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + ct - u1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + ct + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + ct + 3, yy + 8)

@@ -199,7 +199,7 @@ Public Class Form35
                                                 g.DrawString(f, fnt, Brushes.Black, xx + hankakux + 3, yy)
                                                 hankakux = hankakux + f.Length * 16
                                                 sumi = sumi + f.Length
-                                                g.DrawArc(pen1b, hankakux - f.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + hankakux - f.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 ' Æ draws + above - to form one plus-minus sign 17
                                                 ' px wide.
@@ -569,7 +569,7 @@ Public Class Form35
                                                 g3.DrawString(f, fnt, Brushes.Black, xx + hankakux + 3, yy)
                                                 hankakux = hankakux + f.Length * 16
                                                 sumi = sumi + f.Length
-                                                g3.DrawArc(pen1b, hankakux - f.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + hankakux - f.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fnt, Brushes.Black, xx + hankakux + 3, yy - 2)

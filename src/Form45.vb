@@ -254,7 +254,7 @@ Public Class Form45
                 g.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3, yy)
                 ku = ku + ss1.Length * 16
                 i1 = i1 + ss1.Length
-                g.DrawArc(pen1b, ku - ss1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + ku - ss1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                 GoTo 2
             End If
             ' "Æ" draws ± as a "+" with a "-" 10 px below it.
@@ -619,7 +619,7 @@ Public Class Form45
                 g3.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3, yy)
                 ku = ku + ss1.Length * 16
                 i1 = i1 + ss1.Length
-                g3.DrawArc(pen1b, ku - ss1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + ku - ss1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then

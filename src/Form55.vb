@@ -228,7 +228,7 @@ Public Class Form55
                 g.DrawString(work1, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + work1.Length * 16
                 n = n + work1.Length
-                g.DrawArc(pen1b, x - work1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + x - work1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' "Æ" stacks + over - to form ±.
                 g.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
@@ -532,7 +532,7 @@ Public Class Form55
                 g3.DrawString(work1, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + work1.Length * 16
                 n = n + work1.Length
-                g3.DrawArc(pen1b, x - work1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + x - work1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)

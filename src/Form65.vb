@@ -258,7 +258,7 @@ Public Class Form65
                                                 g.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3, yy)
                                                 ax1 = ax1 + ax51.Length * 16
                                                 ax2 = ax2 + ax51.Length
-                                                g.DrawArc(pen1b, ax1 - ax51.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + ax1 - ax51.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 ' "Æ" stacks "+" over "-" in one 17 px cell.
                                                 If Strings.Left(st, 1) = "Æ" Then
@@ -663,7 +663,7 @@ Public Class Form65
                                                 g3.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3, yy)
                                                 ax1 = ax1 + ax51.Length * 16
                                                 ax2 = ax2 + ax51.Length
-                                                g3.DrawArc(pen1b, ax1 - ax51.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + ax1 - ax51.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fnt, Brushes.Black, xx + ax1 + 3, yy - 2)

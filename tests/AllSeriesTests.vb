@@ -103,6 +103,26 @@ Public Class AllSeriesTests
         End With
     End Sub
 
+    ''' <summary>
+    ''' gyou2 and gyou23 set a whole line from xx on, the arc over a "¢…¢" group too.
+    ''' </summary>
+    <Fact>
+    Public Sub ArcGroupIsSetFromXx()
+        With My.MyProject.Forms
+            For Each f As Object In {.Form15, .Form25, .Form35, .Form45, .Form55, .Form65}
+                For Each gyou As String In {"gyou2", "gyou23"}
+                    Dim img As Bitmap = If(gyou = "gyou2", f.img, f.img3)
+                    Using gi As Graphics = Graphics.FromImage(img)
+                        gi.Clear(Color.White)
+                    End Using
+                    CallByName(f, gyou, CallType.Method, 100, 0, "¢12¢", 8)
+                    Assert.True(sumi(img, New Rectangle(0, 0, 100, 100)) = 0, f.Name & " " & gyou)
+                    Assert.True(sumi(img, New Rectangle(100, 0, 100, 100)) > 0, f.Name & " " & gyou)
+                Next
+            Next
+        End With
+    End Sub
+
     <Fact>
     Public Sub PrintingOnForm65ShowsBothSheets()
         Dim f As Form65 = My.MyProject.Forms.Form65
