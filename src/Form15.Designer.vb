@@ -616,7 +616,7 @@ Partial Class Form15
         Me.Button10.Name = "Button10"
         Me.Button10.Size = New System.Drawing.Size(70, 28)
         Me.Button10.TabIndex = 848
-        Me.Button10.Text = "問題選択4"
+        Me.Button10.Text = "問題選択5"
         Me.Button10.UseVisualStyleBackColor = True
         '
         'ComboBox32

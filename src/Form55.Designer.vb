@@ -88,7 +88,7 @@ Partial Class Form55
         Me.Button10.Name = "Button10"
         Me.Button10.Size = New System.Drawing.Size(70, 28)
         Me.Button10.TabIndex = 1080
-        Me.Button10.Text = "問題選択4"
+        Me.Button10.Text = "問題選択5"
         Me.Button10.UseVisualStyleBackColor = True
         '
         'ComboBox39
