@@ -404,7 +404,7 @@ Public Class Form15
                                                                                                 m = m + 10
                                                                                             Else
                                                                                                 If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
-                                                                                                    g.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m, yy - 12 - 5)
+                                                                                                    g.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m, yy - 12 - 5 + 2)
                                                                                                 Else
                                                                                                     g.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m, yy - 12)
                                                                                                 End If

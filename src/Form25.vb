@@ -294,7 +294,7 @@ Public Class Form25
                             x = x + 10
                         Else
                             If t1.Substring(i1, 1) >= "a" And t1.Substring(i1, 1) <= "z" Then
-                                g.DrawString(t1.Substring(i1, 1), fntcc, Brushes.Black, x, yy - 12 - 5)
+                                g.DrawString(t1.Substring(i1, 1), fntcc, Brushes.Black, x, yy - 12 - 5 + 2)
                             Else
                                 g.DrawString(t1.Substring(i1, 1), fnt, Brushes.Black, x, yy - 12)
                             End If

@@ -356,7 +356,7 @@ Public Class Form35
                                                                                                 x = x + 10
                                                                                             Else
                                                                                                 If f1.Substring(zaseki1, 1) >= "a" And f1.Substring(zaseki1, 1) <= "z" Then
-                                                                                                    g.DrawString(f1.Substring(zaseki1, 1), fntcc, Brushes.Black, x, yy - 12 - 5)
+                                                                                                    g.DrawString(f1.Substring(zaseki1, 1), fntcc, Brushes.Black, x, yy - 12 - 5 + 2)
                                                                                                 Else
                                                                                                     g.DrawString(f1.Substring(zaseki1, 1), fnt, Brushes.Black, x, yy - 12)
                                                                                                 End If

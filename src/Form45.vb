@@ -405,7 +405,7 @@ Public Class Form45
                             GoTo 3
                         End If
                         If ss1.Substring(ij, 1) >= "a" And ss1.Substring(ij, 1) <= "z" Then
-                            g.DrawString(ss1.Substring(ij, 1), fntcc, Brushes.Black, ss7, yy - 12 - 5)
+                            g.DrawString(ss1.Substring(ij, 1), fntcc, Brushes.Black, ss7, yy - 12 - 5 + 2)
                         Else
                             g.DrawString(ss1.Substring(ij, 1), fnt, Brushes.Black, ss7, yy - 12)
                         End If

@@ -346,7 +346,7 @@ Public Class Form55
                             g.DrawString("2", fntt, Brushes.Black, itax + 4, yy - 12)
                             itax = itax + 10
                         ElseIf fron.Substring(j, 1) >= "a" And fron.Substring(j, 1) <= "z" Then
-                            g.DrawString(fron.Substring(j, 1), fntcc, Brushes.Black, itax, yy - 12 - 5)
+                            g.DrawString(fron.Substring(j, 1), fntcc, Brushes.Black, itax, yy - 12 - 5 + 2)
                             itax = itax + 14
                         Else
                             g.DrawString(fron.Substring(j, 1), fnt, Brushes.Black, itax, yy - 12)

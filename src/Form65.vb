@@ -428,7 +428,7 @@ Public Class Form65
 
                                                                                             Else
                                                                                                 If ax161.Substring(i15, 1) >= "a" And ax161.Substring(i15, 1) <= "z" Then
-                                                                                                    g.DrawString(ax161.Substring(i15, 1), fntcc, Brushes.Black, ax10, yy - 12 - 5)
+                                                                                                    g.DrawString(ax161.Substring(i15, 1), fntcc, Brushes.Black, ax10, yy - 12 - 5 + 2)
                                                                                                 Else
                                                                                                     g.DrawString(ax161.Substring(i15, 1), fnt, Brushes.Black, ax10, yy - 12)
 
