@@ -514,6 +514,8 @@ Public Class Form15
         Next
 
 
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but draws onto g3, the 230x600 img3 bitmap. su and xx must keep
@@ -833,6 +835,8 @@ Public Class Form15
         Next
 
 
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Fills mondai and monkotas for the 20 slots from ComboBox1 to ComboBox20. For slot b,

@@ -364,6 +364,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Follows the same rules as gyou2 but draws onto img3 through g3, an image only 230 px wide.
@@ -621,6 +623,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the 20 problems from slots ComboBox1 to ComboBox20. Slot n's two equations go to

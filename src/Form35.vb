@@ -468,6 +468,8 @@ Public Class Form35
             st = st.Remove(0, 1)
         Next
 
+        fg.Dispose()
+        fimg.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout routine as gyou2, drawing onto g3 (the 230×600 bitmap) instead of g. Keep the
@@ -777,6 +779,8 @@ Public Class Form35
             st = st.Remove(0, 1)
         Next
 
+        fg.Dispose()
+        fimg.Dispose()
     End Sub
     ''' <summary>
     ''' Slot n stores its first equation at index n and its second at n + 30, so the twenty slots

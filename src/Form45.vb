@@ -486,6 +486,8 @@ Public Class Form45
             End If
             st = st.Remove(0, 1)
         Next
+        g6.Dispose()
+        imgg.Dispose()
     End Sub
     ''' <summary>
     ''' This uses the same layout rules and marks as gyou2 but draws onto g3, the 230x600 img3. A
@@ -820,6 +822,8 @@ Public Class Form45
             End If
             st = st.Remove(0, 1)
         Next
+        g6.Dispose()
+        imgg.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the 20 problems from the slot combo boxes. Slot n keeps two strings at mondai(n) and

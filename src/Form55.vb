@@ -421,6 +421,8 @@ Public Class Form55
             End If
             st = st.Remove(0, 1)
         Next i
+        itag.Dispose()
+        ita.Dispose()
     End Sub
     ''' <summary>
     ''' This uses the same layout rules as gyou2 but draws onto img3 through g3. A change to either
@@ -695,6 +697,8 @@ Public Class Form55
             End If
             st = st.Remove(0, 1)
         Next i
+        itag.Dispose()
+        ita.Dispose()
     End Sub
 
     ''' <summary>

@@ -539,6 +539,8 @@ Public Class Form65
             End If
             st = st.Remove(0, 1)
         Next
+        igib.Dispose()
+        ibib.Dispose()
     End Sub
     ''' <summary>
     ''' Follows the same token rules and spacing as gyou2 but draws on g3, the 230x600 img3. A
@@ -885,6 +887,8 @@ Public Class Form65
             End If
             st = st.Remove(0, 1)
         Next
+        igib.Dispose()
+        ibib.Dispose()
     End Sub
     ''' <summary>
     ''' Fills the 20 problem slots from ComboBox1 to ComboBox20. For slot n it stores the four
