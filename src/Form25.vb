@@ -647,9 +647,8 @@ Public Class Form25
         For i = 1 To t
             num = num + 1
             ' A slot is regenerated while its two equations equal those of any of slots 1 to 19.
-            ' An unhandled code, or an empty slot, gives two empty strings; an empty
-            ' key never counts as a duplicate, so that slot is stored empty instead of being
-            ' retried.
+            ' An unhandled code, or an empty slot, gives two empty strings; an empty key never
+            ' counts as a duplicate, so that slot is stored empty instead of being retried.
             Do
                 d1 = ""
                 d2 = ""
