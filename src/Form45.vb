@@ -1254,7 +1254,7 @@ Public Class Form45
     ''' <summary>
     ''' Closing this form also closes both print forms.
     ''' </summary>
-    Private Sub Form35_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+    Private Sub Form45_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Form46.Close()
         Form47.Close()
     End Sub

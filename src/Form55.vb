@@ -1161,7 +1161,7 @@ Public Class Form55
     ''' <summary>
     ''' Closes both sheets when this form closes.
     ''' </summary>
-    Private Sub Form35_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+    Private Sub Form55_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Form56.Close()
         Form57.Close()
     End Sub

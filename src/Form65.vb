@@ -1426,7 +1426,7 @@ Public Class Form65
     ''' <summary>
     ''' Closing this form also closes both sheet forms.
     ''' </summary>
-    Private Sub Form35_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
+    Private Sub Form65_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
         Form66.Close()
         Form67.Close()
     End Sub
@@ -1664,7 +1664,7 @@ Public Class Form65
     ''' The designer gave ComboBox1 its own list. Clearing every box first means all 25 selector
     ''' boxes offer the same 42 names.
     ''' </summary>
-    Private Sub Form55_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form65_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ComboBox1.Items.Clear()
 
         ComboBox2.Items.Clear()
