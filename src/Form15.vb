@@ -301,7 +301,7 @@ Public Class Form15
                                                                         If st2 = "1" Then
                                                                             g.DrawString(st1, fnt, Brushes.Black, xx + xpl, yy)
                                                                             xpl = xpl + st1.Length * 15
-                                                                            rei2 = rei2 + st1.ToString.Length
+                                                                            rei2 = rei2 + st1.Length
 
                                                                         Else
 
@@ -312,8 +312,8 @@ Public Class Form15
                                                                             ' 5, the pen advances 43 px, and the fraction counts
                                                                             ' 3 units. The numerator sits at yy - 12 and the
                                                                             ' denominator 23 px lower.
-                                                                            If st1.ToString.Length < st2.ToString.Length Then
-                                                                                o = (st2.ToString.Length - st1.ToString.Length) * 7
+                                                                            If st1.Length < st2.Length Then
+                                                                                o = (st2.Length - st1.Length) * 7
 
                                                                                 m = xx + xpl + 5
                                                                                 f = 0
@@ -363,17 +363,17 @@ Public Class Form15
                                                                                     End If
 
                                                                                 Next
-                                                                                l = st2.ToString.Length * 13 + 5
+                                                                                l = st2.Length * 13 + 5
                                                                                 g.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 13, 25 + yy - 12)
                                                                                 xpl = xpl + l + 7 + 5
-                                                                                rei2 = rei2 + st2.ToString.Length + 1
+                                                                                rei2 = rei2 + st2.Length + 1
 
                                                                             Else
 
                                                                                 ' When the numerator is as long or longer, o shifts
                                                                                 ' the denominator instead. Example: "#13/2#" gives o
                                                                                 ' = 7 and l = 2 * 14 + 5 = 33.
-                                                                                o = (st1.ToString.Length - st2.ToString.Length) * 7
+                                                                                o = (st1.Length - st2.Length) * 7
 
                                                                                 m = xx + xpl + 5
                                                                                 f = 0
@@ -442,13 +442,13 @@ Public Class Form15
                                                                                     End If
 
                                                                                 Next
-                                                                                l = st1.ToString.Length * 14 + 5
+                                                                                l = st1.Length * 14 + 5
                                                                                 g.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 7 + f, 25 + yy - 12)
                                                                                 ' The pen advance equals l + 7 + f. The fraction
                                                                                 ' counts as the numerator length plus 1 toward the
                                                                                 ' line limit.
                                                                                 xpl = xpl + l + 7 + 5 + f - 5
-                                                                                rei2 = rei2 + st1.ToString.Length + 1
+                                                                                rei2 = rei2 + st1.Length + 1
 
                                                                             End If
 
@@ -659,12 +659,12 @@ Public Class Form15
                                                                         If st2 = "1" Then
                                                                             g3.DrawString(st1, fnt, Brushes.Black, xx + xpl, yy)
                                                                             xpl = xpl + st1.Length * 15
-                                                                            rei2 = rei2 + st1.ToString.Length
+                                                                            rei2 = rei2 + st1.Length
 
                                                                         Else
 
-                                                                            If st1.ToString.Length < st2.ToString.Length Then
-                                                                                o = (st2.ToString.Length - st1.ToString.Length) * 7
+                                                                            If st1.Length < st2.Length Then
+                                                                                o = (st2.Length - st1.Length) * 7
 
                                                                                 m = xx + xpl + 5
                                                                                 f = 0
@@ -714,14 +714,14 @@ Public Class Form15
                                                                                     End If
 
                                                                                 Next
-                                                                                l = st2.ToString.Length * 13 + 5
+                                                                                l = st2.Length * 13 + 5
                                                                                 g3.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 13, 25 + yy - 12)
                                                                                 xpl = xpl + l + 7 + 5
-                                                                                rei2 = rei2 + st2.ToString.Length + 1
+                                                                                rei2 = rei2 + st2.Length + 1
 
                                                                             Else
 
-                                                                                o = (st1.ToString.Length - st2.ToString.Length) * 7
+                                                                                o = (st1.Length - st2.Length) * 7
 
                                                                                 m = xx + xpl + 5
                                                                                 f = 0
@@ -780,10 +780,10 @@ Public Class Form15
                                                                                     End If
 
                                                                                 Next
-                                                                                l = st1.ToString.Length * 14 + 5
+                                                                                l = st1.Length * 14 + 5
                                                                                 g3.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 7 + f, 25 + yy - 12)
                                                                                 xpl = xpl + l + 7 + 5 + f - 5
-                                                                                rei2 = rei2 + st1.ToString.Length + 1
+                                                                                rei2 = rei2 + st1.Length + 1
 
                                                                             End If
 

@@ -222,9 +222,9 @@ Public Class Form25
                 ElseIf t2 = "1" Then
                     g.DrawString(t1, fnt, Brushes.Black, xx + ct, yy)
                     ct = ct + t1.Length * 15
-                    ct1 = ct1 + t1.ToString.Length
-                ElseIf t1.ToString.Length < t2.ToString.Length Then
-                    lh1 = (t2.ToString.Length - t1.ToString.Length) * 7
+                    ct1 = ct1 + t1.Length
+                ElseIf t1.Length < t2.Length Then
+                    lh1 = (t2.Length - t1.Length) * 7
                     x = xx + ct + 5
                     rt = 0
                     sln1 = 0
@@ -266,12 +266,12 @@ Public Class Form25
                             g.DrawString(t2.Substring(i1, 1), fnt, Brushes.Black, xx + ct + 5 + 15 * i1, 23 + yy - 12)
                         End If
                     Next
-                    lw = t2.ToString().Length * 13 + 5
+                    lw = t2.Length * 13 + 5
                     g.DrawLine(pen1b, xx + ct + 5, 25 + yy - 12, xx + ct + lw + 13, 25 + yy - 12)
                     ct = ct + lw + 7 + 5
-                    ct1 = ct1 + t2.ToString().Length + 1
+                    ct1 = ct1 + t2.Length + 1
                 Else
-                    lh1 = (t1.ToString.Length - t2.ToString.Length) * 7
+                    lh1 = (t1.Length - t2.Length) * 7
                     x = xx + ct + 5
                     rt = 0
                     sln1 = 0
@@ -324,10 +324,10 @@ Public Class Form25
                             g.DrawString(t2.Substring(i1, 1), fnt, Brushes.Black, xx + ct + 5 + lh1 + klen + 15 * i1, 23 + yy - 12)
                         End If
                     Next
-                    lw = t1.ToString.Length * 14 + 5
+                    lw = t1.Length * 14 + 5
                     g.DrawLine(pen1b, xx + ct + 5, 25 + yy - 12, xx + ct + lw + 7 + rt, 25 + yy - 12)
                     ct = ct + lw + 7 + 5 + rt - 5
-                    ct1 = ct1 + t1.ToString.Length + 1
+                    ct1 = ct1 + t1.Length + 1
                 End If
             Else
                 g.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + ct, yy)
@@ -492,9 +492,9 @@ Public Class Form25
                 ElseIf t2 = "1" Then
                     g3.DrawString(t1, fnt, Brushes.Black, xx + ct, yy)
                     ct = ct + t1.Length * 15
-                    ct1 = ct1 + t1.ToString.Length
-                ElseIf t1.ToString.Length < t2.ToString.Length Then
-                    lh1 = (t2.ToString.Length - t1.ToString.Length) * 7
+                    ct1 = ct1 + t1.Length
+                ElseIf t1.Length < t2.Length Then
+                    lh1 = (t2.Length - t1.Length) * 7
                     x = xx + ct + 5
                     rt = 0
                     sln1 = 0
@@ -536,12 +536,12 @@ Public Class Form25
                             g3.DrawString(t2.Substring(i1, 1), fnt, Brushes.Black, xx + ct + 5 + 15 * i1, 23 + yy - 12)
                         End If
                     Next
-                    lw = t2.ToString().Length * 13 + 5
+                    lw = t2.Length * 13 + 5
                     g3.DrawLine(pen1b, xx + ct + 5, 25 + yy - 12, xx + ct + lw + 13, 25 + yy - 12)
                     ct = ct + lw + 7 + 5
-                    ct1 = ct1 + t2.ToString().Length + 1
+                    ct1 = ct1 + t2.Length + 1
                 Else
-                    lh1 = (t1.ToString.Length - t2.ToString.Length) * 7
+                    lh1 = (t1.Length - t2.Length) * 7
                     x = xx + ct + 5
                     rt = 0
                     sln1 = 0
@@ -591,10 +591,10 @@ Public Class Form25
                             g3.DrawString(t2.Substring(i1, 1), fnt, Brushes.Black, xx + ct + 5 + lh1 + klen + 15 * i1, 23 + yy - 12)
                         End If
                     Next
-                    lw = t1.ToString.Length * 14 + 5
+                    lw = t1.Length * 14 + 5
                     g3.DrawLine(pen1b, xx + ct + 5, 25 + yy - 12, xx + ct + lw + 7 + rt, 25 + yy - 12)
                     ct = ct + lw + 7 + 5 + rt - 5
-                    ct1 = ct1 + t1.ToString.Length + 1
+                    ct1 = ct1 + t1.Length + 1
                 End If
             Else
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + ct, yy)

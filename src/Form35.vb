@@ -253,15 +253,15 @@ Public Class Form35
                                                                         If f2 = "1" Then
                                                                             g.DrawString(f1, fnt, Brushes.Black, xx + hankakux, yy)
                                                                             hankakux = hankakux + f1.Length * 15
-                                                                            sumi = sumi + f1.ToString.Length
+                                                                            sumi = sumi + f1.Length
                                                                         Else
                                                                             ' The shorter part is centred by shifting it 7 px
                                                                             ' per missing character. Numerator "1" over
                                                                             ' denominator "12" gives sokax = 7. In this branch
                                                                             ' the denominator starts at the left edge and the
                                                                             ' numerator is shifted.
-                                                                            If f1.ToString.Length < f2.ToString.Length Then '1の長さが２より小さい時
-                                                                                sokax = (f2.ToString.Length - f1.ToString.Length) * 7
+                                                                            If f1.Length < f2.Length Then '1の長さが２より小さい時
+                                                                                sokax = (f2.Length - f1.Length) * 7
                                                                                 x = xx + hankakux + 5
                                                                                 syu = 0
                                                                                 x1 = 0
@@ -317,10 +317,10 @@ Public Class Form35
                                                                                 ' two-character denominator, zikan = 2 * 13 + 5 =
                                                                                 ' 31. The bar runs from 5 px to 44 px past the
                                                                                 ' start, and the pen advances 31 + 7 + 5 = 43 px.
-                                                                                zikan = f2.ToString.Length * 13 + 5
+                                                                                zikan = f2.Length * 13 + 5
                                                                                 g.DrawLine(pen1b, xx + hankakux + 5, 25 + yy - 12, xx + hankakux + zikan + 13, 25 + yy - 12)
                                                                                 hankakux = hankakux + zikan + 7 + 5 '分数の中の数字の長さの調整0524
-                                                                                sumi = sumi + f2.ToString.Length + 1
+                                                                                sumi = sumi + f2.Length + 1
 
 
                                                                             Else                                   '1の長さが２より大きい時
@@ -328,7 +328,7 @@ Public Class Form35
                                                                                 ' as the denominator. The denominator is shifted
                                                                                 ' right by sokax, plus buf2 = 2 when the numerator
                                                                                 ' holds a √.
-                                                                                sokax = (f1.ToString.Length - f2.ToString.Length) * 7
+                                                                                sokax = (f1.Length - f2.Length) * 7
                                                                                 x = xx + hankakux + 5
                                                                                 syu = 0
                                                                                 x1 = 0
@@ -398,10 +398,10 @@ Public Class Form35
                                                                                 ' 54 px past the start, and the pen advances 47 + 7
                                                                                 ' + 5 - 5 = 54 px. With a √, the bar end and the
                                                                                 ' advance both grow by syu = 6.
-                                                                                zikan = f1.ToString.Length * 14 + 5
+                                                                                zikan = f1.Length * 14 + 5
                                                                                 g.DrawLine(pen1b, xx + hankakux + 5, 25 + yy - 12, xx + hankakux + zikan + 7 + syu, 25 + yy - 12)
                                                                                 hankakux = hankakux + zikan + 7 + 5 + syu - 5   '√の有無の分幅を調整0723
-                                                                                sumi = sumi + f1.ToString.Length + 1
+                                                                                sumi = sumi + f1.Length + 1
                                                                             End If
                                                                         End If
                                                                     End If
@@ -613,10 +613,10 @@ Public Class Form35
                                                                         If f2 = "1" Then
                                                                             g3.DrawString(f1, fnt, Brushes.Black, xx + hankakux, yy)
                                                                             hankakux = hankakux + f1.Length * 15
-                                                                            sumi = sumi + f1.ToString.Length
+                                                                            sumi = sumi + f1.Length
                                                                         Else
-                                                                            If f1.ToString.Length < f2.ToString.Length Then '1の長さが２より小さい時
-                                                                                sokax = (f2.ToString.Length - f1.ToString.Length) * 7
+                                                                            If f1.Length < f2.Length Then '1の長さが２より小さい時
+                                                                                sokax = (f2.Length - f1.Length) * 7
                                                                                 x = xx + hankakux + 5
                                                                                 syu = 0
                                                                                 x1 = 0
@@ -664,14 +664,14 @@ Public Class Form35
                                                                                         g3.DrawString(f2.Substring(zaseki1, 1), fnt, Brushes.Black, xx + hankakux + 5 + 15 * zaseki1, 23 + yy - 12)
                                                                                     End If
                                                                                 Next
-                                                                                zikan = f2.ToString.Length * 13 + 5
+                                                                                zikan = f2.Length * 13 + 5
                                                                                 g3.DrawLine(pen1b, xx + hankakux + 5, 25 + yy - 12, xx + hankakux + zikan + 13, 25 + yy - 12)
                                                                                 hankakux = hankakux + zikan + 7 + 5 '分数の中の数字の長さの調整0524
-                                                                                sumi = sumi + f2.ToString.Length + 1
+                                                                                sumi = sumi + f2.Length + 1
 
 
                                                                             Else                                   '1の長さが２より大きい時
-                                                                                sokax = (f1.ToString.Length - f2.ToString.Length) * 7
+                                                                                sokax = (f1.Length - f2.Length) * 7
                                                                                 x = xx + hankakux + 5
                                                                                 syu = 0
                                                                                 x1 = 0
@@ -725,10 +725,10 @@ Public Class Form35
                                                                                         g3.DrawString(f2.Substring(zaseki1, 1), fnt, Brushes.Black, xx + hankakux + 5 + sokax + buf2 + 15 * zaseki1, 23 + yy - 12)
                                                                                     End If
                                                                                 Next
-                                                                                zikan = f1.ToString.Length * 14 + 5
+                                                                                zikan = f1.Length * 14 + 5
                                                                                 g3.DrawLine(pen1b, xx + hankakux + 5, 25 + yy - 12, xx + hankakux + zikan + 7 + syu, 25 + yy - 12)
                                                                                 hankakux = hankakux + zikan + 7 + 5 + syu - 5   '√の有無の分幅を調整0723
-                                                                                sumi = sumi + f1.ToString.Length + 1
+                                                                                sumi = sumi + f1.Length + 1
                                                                             End If
                                                                         End If
                                                                     End If

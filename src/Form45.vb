@@ -307,14 +307,14 @@ Public Class Form45
                 If ss2 = "1" Then
                     g.DrawString(ss1, fnt, Brushes.Black, xx + ku, yy)
                     ku = ku + ss1.Length * 15
-                    i1 = i1 + ss1.ToString.Length
+                    i1 = i1 + ss1.Length
                     GoTo 2
                 End If
                 ' Otherwise the shorter part is centred by 7 px per character of difference, which
                 ' is half the 14 px advance. For "#1/12#", i3 = (2-1)*7 = 7, so the 1 sits over
                 ' the middle of the 12.
-                If ss1.ToString.Length < ss2.ToString.Length Then
-                    i3 = (ss2.ToString.Length - ss1.ToString.Length) * 7
+                If ss1.Length < ss2.Length Then
+                    i3 = (ss2.Length - ss1.Length) * 7
                     ss7 = xx + ku + 5
                     ss8 = 0
                     ss4 = 0
@@ -369,12 +369,12 @@ Public Class Form45
                     Next
                     ' A two-character denominator gives boshi = 2*13+5 = 31, a bar from ku+5 to
                     ' ku+44, and ku growing by 31+12 = 43.
-                    boshi = ss2.ToString.Length * 13 + 5
+                    boshi = ss2.Length * 13 + 5
                     g.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 13, 23 + 2 + yy - 12)
                     ku = ku + boshi + 7 + 5
-                    i1 = i1 + ss2.ToString.Length + 1
+                    i1 = i1 + ss2.Length + 1
                 Else
-                    i3 = (ss1.ToString.Length - ss2.ToString.Length) * 7
+                    i3 = (ss1.Length - ss2.Length) * 7
                     ss7 = xx + ku + 5
                     ss8 = 0
                     ss4 = 0
@@ -440,10 +440,10 @@ Public Class Form45
                     ' With a numerator at least as long as the denominator, e.g. "#3/4#", boshi =
                     ' 1*14+5 = 19. ku then grows by 2+19+7 = 28 in total, plus ss8 when there is a
                     ' radical.
-                    boshi = ss1.ToString.Length * 14 + 5
+                    boshi = ss1.Length * 14 + 5
                     g.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 7 + ss8, 23 + 2 + yy - 12)
                     ku = ku + boshi + 7 + 5 + ss8 - 5
-                    i1 = i1 + ss1.ToString.Length + 1
+                    i1 = i1 + ss1.Length + 1
                 End If
 
 
@@ -668,11 +668,11 @@ Public Class Form45
                 If ss2 = "1" Then
                     g3.DrawString(ss1, fnt, Brushes.Black, xx + ku, yy)
                     ku = ku + ss1.Length * 15
-                    i1 = i1 + ss1.ToString.Length
+                    i1 = i1 + ss1.Length
                     GoTo 2
                 End If
-                If ss1.ToString.Length < ss2.ToString.Length Then
-                    i3 = (ss2.ToString.Length - ss1.ToString.Length) * 7
+                If ss1.Length < ss2.Length Then
+                    i3 = (ss2.Length - ss1.Length) * 7
                     ss7 = xx + ku + 5
                     ss8 = 0
                     ss4 = 0
@@ -721,12 +721,12 @@ Public Class Form45
                             g3.DrawString(ss2.Substring(ij, 1), fnt, Brushes.Black, xx + ku + 5 + 15 * ij, 23 + yy - 12)
                         End If
                     Next
-                    boshi = ss2.ToString.Length * 13 + 5
+                    boshi = ss2.Length * 13 + 5
                     g3.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 13, 23 + 2 + yy - 12)
                     ku = ku + boshi + 7 + 5
-                    i1 = i1 + ss2.ToString.Length + 1
+                    i1 = i1 + ss2.Length + 1
                 Else
-                    i3 = (ss1.ToString.Length - ss2.ToString.Length) * 7
+                    i3 = (ss1.Length - ss2.Length) * 7
                     ss7 = xx + ku + 5
                     ss8 = 0
                     ss4 = 0
@@ -785,10 +785,10 @@ Public Class Form45
                             g3.DrawString(ss2.Substring(ij, 1), fnt, Brushes.Black, xx + ku + 5 + i3 + ss6 + 15 * ij, 23 + yy - 12)
                         End If
                     Next
-                    boshi = ss1.ToString.Length * 14 + 5
+                    boshi = ss1.Length * 14 + 5
                     g3.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 7 + ss8, 23 + 2 + yy - 12)
                     ku = ku + boshi + 7 + 5 + ss8 - 5
-                    i1 = i1 + ss1.ToString.Length + 1
+                    i1 = i1 + ss1.Length + 1
                 End If
 
 

@@ -268,11 +268,11 @@ Public Class Form55
                 ElseIf bak = "1" Then
                     g.DrawString(fron, fnt, Brushes.Black, xx + x, yy)
                     x = x + fron.Length * 15
-                    n = n + fron.ToString.Length
-                ElseIf fron.ToString.Length < bak.ToString.Length Then
+                    n = n + fron.Length
+                ElseIf fron.Length < bak.Length Then
                     ' A shorter numerator is centred over the denominator by half a 14 px glyph
                     ' per extra character. "1" over "12" gives nn = 7.
-                    nn = (bak.ToString.Length - fron.ToString.Length) * 7
+                    nn = (bak.Length - fron.Length) * 7
                     itax = xx + x + 5
                     kk = 0
                     cut = 0
@@ -319,12 +319,12 @@ Public Class Form55
                             g.DrawString(bak.Substring(j, 1), fnt, Brushes.Black, xx + x + 5 + 15 * j, 23 + yy - 12)
                         End If
                     Next j
-                    kara = bak.ToString.Length * 13 + 5
+                    kara = bak.Length * 13 + 5
                     g.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + kara + 13, 25 + yy - 12)
                     x = x + kara + 7 + 5
-                    n = n + bak.ToString.Length + 1
+                    n = n + bak.Length + 1
                 Else
-                    nn = (fron.ToString.Length - bak.ToString.Length) * 7
+                    nn = (fron.Length - bak.Length) * 7
                     itax = xx + x + 5
                     kk = 0
                     cut = 0
@@ -381,10 +381,10 @@ Public Class Form55
                     ' The bar and the advance follow the numerator and are widened by kk (6 px)
                     ' when a root is present. "12" over "5" gives kara = 33, a bar from x+5 to
                     ' x+40, and an advance of 40 on top of the 2 px added before.
-                    kara = fron.ToString.Length * 14 + 5
+                    kara = fron.Length * 14 + 5
                     g.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + kara + 7 + kk, 25 + yy - 12)
                     x = x + kara + 7 + 5 + kk - 5
-                    n = n + fron.ToString.Length + 1
+                    n = n + fron.Length + 1
                 End If
             Else
                 g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy)
@@ -568,9 +568,9 @@ Public Class Form55
                 ElseIf bak = "1" Then
                     g3.DrawString(fron, fnt, Brushes.Black, xx + x, yy)
                     x = x + fron.Length * 15
-                    n = n + fron.ToString.Length
-                ElseIf fron.ToString.Length < bak.ToString.Length Then
-                    nn = (bak.ToString.Length - fron.ToString.Length) * 7
+                    n = n + fron.Length
+                ElseIf fron.Length < bak.Length Then
+                    nn = (bak.Length - fron.Length) * 7
                     itax = xx + x + 5
                     kk = 0
                     cut = 0
@@ -611,12 +611,12 @@ Public Class Form55
                             g3.DrawString(bak.Substring(j, 1), fnt, Brushes.Black, xx + x + 5 + 15 * j, 23 + yy - 12)
                         End If
                     Next j
-                    kara = bak.ToString.Length * 13 + 5
+                    kara = bak.Length * 13 + 5
                     g3.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + kara + 13, 25 + yy - 12)
                     x = x + kara + 7 + 5
-                    n = n + bak.ToString.Length + 1
+                    n = n + bak.Length + 1
                 Else
-                    nn = (fron.ToString.Length - bak.ToString.Length) * 7
+                    nn = (fron.Length - bak.Length) * 7
                     itax = xx + x + 5
                     kk = 0
                     cut = 0
@@ -665,10 +665,10 @@ Public Class Form55
                             g3.DrawString(bak.Substring(j, 1), fnt, Brushes.Black, xx + x + 5 + nn + cut2 + 15 * j, 23 + yy - 12)
                         End If
                     Next j
-                    kara = fron.ToString.Length * 14 + 5
+                    kara = fron.Length * 14 + 5
                     g3.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + kara + 7 + kk, 25 + yy - 12)
                     x = x + kara + 7 + 5 + kk - 5
-                    n = n + fron.ToString.Length + 1
+                    n = n + fron.Length + 1
                 End If
             Else
                 g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + x, yy)

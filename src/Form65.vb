@@ -315,21 +315,21 @@ Public Class Form65
                                                                         If ax162 = "1" Then
                                                                             g.DrawString(ax161, fnt, Brushes.Black, xx + ax1, yy)
                                                                             ax1 = ax1 + ax161.Length * 15
-                                                                            ax2 = ax2 + ax161.ToString.Length
+                                                                            ax2 = ax2 + ax161.Length
                                                                         Else
 
                                                                             ' In the stacked form the numerator sits at yy - 12,
                                                                             ' the denominator at yy + 11 and the bar at yy + 13.
                                                                             ' ax8 shifts the shorter part right by 7 px for each
                                                                             ' character of difference so it sits centred.
-                                                                            If ax161.ToString.Length < ax162.ToString.Length Then
+                                                                            If ax161.Length < ax162.Length Then
 
                                                                                 ' Here the numerator is the shorter part, so ax8
                                                                                 ' moves the numerator. Example: #1/12# gives ax8 = 7
                                                                                 ' and ax9 = 2 * 13 + 5 = 31. The bar runs from +5 to
                                                                                 ' +44, and the pen moves 31 + 12 = 43 px after the 2
                                                                                 ' px lead-in.
-                                                                                ax8 = (ax162.ToString.Length - ax161.ToString.Length) * 7
+                                                                                ax8 = (ax162.Length - ax161.Length) * 7
                                                                                 ax10 = xx + ax1 + 5
                                                                                 ax11 = 0
                                                                                 ax12 = 0
@@ -384,10 +384,10 @@ Public Class Form65
                                                                                     End If
 
                                                                                 Next
-                                                                                ax9 = ax162.ToString.Length * 13 + 5
+                                                                                ax9 = ax162.Length * 13 + 5
                                                                                 g.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 13, 25 + yy - 12)
                                                                                 ax1 = ax1 + ax9 + 7 + 5
-                                                                                ax2 = ax2 + ax162.ToString.Length + 1
+                                                                                ax2 = ax2 + ax162.Length + 1
 
                                                                             Else
                                                                                 ' Here the numerator is at least as long, so ax8
@@ -396,7 +396,7 @@ Public Class Form65
                                                                                 ' ax11 = 6 when it holds a root. Example: #12/5#
                                                                                 ' gives ax8 = 7 and ax9 = 33, and the pen moves 33 +
                                                                                 ' 7 + 5 - 5 = 40 px.
-                                                                                ax8 = (ax161.ToString.Length - ax162.ToString.Length) * 7
+                                                                                ax8 = (ax161.Length - ax162.Length) * 7
                                                                                 ax10 = xx + ax1 + 5
                                                                                 ax11 = 0
                                                                                 ax12 = 0
@@ -469,10 +469,10 @@ Public Class Form65
                                                                                         g.DrawString(ax162.Substring(i4, 1), fnt, Brushes.Black, xx + ax1 + 5 + ax8 + ax15 + 15 * i4, 23 + yy - 12)
                                                                                     End If
                                                                                 Next
-                                                                                ax9 = ax161.ToString.Length * 14 + 5
+                                                                                ax9 = ax161.Length * 14 + 5
                                                                                 g.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 7 + ax11, 25 + yy - 12)
                                                                                 ax1 = ax1 + ax9 + 7 + 5 + ax11 - 5
-                                                                                ax2 = ax2 + ax161.ToString.Length + 1
+                                                                                ax2 = ax2 + ax161.Length + 1
                                                                             End If
 
                                                                         End If
@@ -706,12 +706,12 @@ Public Class Form65
                                                                         If ax162 = "1" Then
                                                                             g3.DrawString(ax161, fnt, Brushes.Black, xx + ax1, yy)
                                                                             ax1 = ax1 + ax161.Length * 15
-                                                                            ax2 = ax2 + ax161.ToString.Length
+                                                                            ax2 = ax2 + ax161.Length
                                                                         Else
 
-                                                                            If ax161.ToString.Length < ax162.ToString.Length Then
+                                                                            If ax161.Length < ax162.Length Then
 
-                                                                                ax8 = (ax162.ToString.Length - ax161.ToString.Length) * 7
+                                                                                ax8 = (ax162.Length - ax161.Length) * 7
                                                                                 ax10 = xx + ax1 + 5
                                                                                 ax11 = 0
                                                                                 ax12 = 0
@@ -763,13 +763,13 @@ Public Class Form65
                                                                                     End If
 
                                                                                 Next
-                                                                                ax9 = ax162.ToString.Length * 13 + 5
+                                                                                ax9 = ax162.Length * 13 + 5
                                                                                 g3.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 13, 25 + yy - 12)
                                                                                 ax1 = ax1 + ax9 + 7 + 5
-                                                                                ax2 = ax2 + ax162.ToString.Length + 1
+                                                                                ax2 = ax2 + ax162.Length + 1
 
                                                                             Else
-                                                                                ax8 = (ax161.ToString.Length - ax162.ToString.Length) * 7
+                                                                                ax8 = (ax161.Length - ax162.Length) * 7
                                                                                 ax10 = xx + ax1 + 5
                                                                                 ax11 = 0
                                                                                 ax12 = 0
@@ -828,10 +828,10 @@ Public Class Form65
                                                                                         g3.DrawString(ax162.Substring(i4, 1), fnt, Brushes.Black, xx + ax1 + 5 + ax8 + ax15 + 15 * i4, 23 + yy - 12)
                                                                                     End If
                                                                                 Next
-                                                                                ax9 = ax161.ToString.Length * 14 + 5
+                                                                                ax9 = ax161.Length * 14 + 5
                                                                                 g3.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 7 + ax11, 25 + yy - 12)
                                                                                 ax1 = ax1 + ax9 + 7 + 5 + ax11 - 5
-                                                                                ax2 = ax2 + ax161.ToString.Length + 1
+                                                                                ax2 = ax2 + ax161.Length + 1
                                                                             End If
 
                                                                         End If
