@@ -295,8 +295,8 @@ Public Class Form35
                                                                                             End If
                                                                                         End If
                                                                                     End If
-                                                                                    If syu = 6 = True Then
-                                                                                        If f1.Substring(zaseki1, 1) = "+" = True Or f1.Substring(zaseki1, 1) = "-" = True Then
+                                                                                    If syu = 6 Then
+                                                                                        If f1.Substring(zaseki1, 1) = "+" Or f1.Substring(zaseki1, 1) = "-" Then
                                                                                             hankaku = x + 5 - 14
                                                                                         End If
                                                                                     End If
@@ -650,8 +650,8 @@ Public Class Form35
                                                                                             End If
                                                                                         End If
                                                                                     End If
-                                                                                    If syu = 6 = True Then
-                                                                                        If f1.Substring(zaseki1, 1) = "+" = True Or f1.Substring(zaseki1, 1) = "-" = True Then
+                                                                                    If syu = 6 Then
+                                                                                        If f1.Substring(zaseki1, 1) = "+" Or f1.Substring(zaseki1, 1) = "-" Then
                                                                                             hankaku = x + 5 - 14
                                                                                         End If
                                                                                     End If
