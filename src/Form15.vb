@@ -1233,14 +1233,12 @@ Public Class Form15
 
         ' 共通の保存先パス
         Dim sWriter As StreamWriter = Nothing
-        Dim dirfnm As String
         ' GetFullPath resolves against the current working directory, so the folder depends on
         ' where the process was started.
         Dim strpass As String = Path.GetFullPath(".\datar11\")
-        dirfnm = strpass
         ' フォルダが存在しなければ作成
-        If Not Directory.Exists(dirfnm) Then
-            MessageBox.Show("フォルダー[" & dirfnm & "]は存在しませんので，作成します。")
+        If Not Directory.Exists(strpass) Then
+            MessageBox.Show("フォルダー[" & strpass & "]は存在しませんので，作成します。")
             Directory.CreateDirectory(strpass)
         End If
 
@@ -1345,13 +1343,10 @@ Public Class Form15
     ''' lists files only, not subfolders.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim sReader As StreamReader = Nothing
 
-        Dim dirfnm As String
         Dim strpass As String = Path.GetFullPath(".\datar11\")
-        dirfnm = strpass
-        If Not Directory.Exists(dirfnm) Then
-            MessageBox.Show("フォルダー[" & dirfnm & "]は存在しませんので，作成します。")
+        If Not Directory.Exists(strpass) Then
+            MessageBox.Show("フォルダー[" & strpass & "]は存在しませんので，作成します。")
             Directory.CreateDirectory(strpass)
         End If
 
@@ -1381,12 +1376,9 @@ Public Class Form15
     ''' Same refresh as ComboBox37_MouseMove, so the save and load lists stay identical.
     ''' </summary>
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        Dim sReader As StreamReader = Nothing
-        Dim dirfnm As String
         Dim strpass As String = Path.GetFullPath(".\datar11\")
-        dirfnm = strpass
-        If Not Directory.Exists(dirfnm) Then
-            MessageBox.Show("フォルダー[" & dirfnm & "]は存在しませんので，作成します。")
+        If Not Directory.Exists(strpass) Then
+            MessageBox.Show("フォルダー[" & strpass & "]は存在しませんので，作成します。")
             Directory.CreateDirectory(strpass)
         End If
 

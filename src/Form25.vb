@@ -995,9 +995,8 @@ Public Class Form25
         strPath = System.IO.Path.GetFullPath(".\datar21\")
 
         ' 保存先のフォルダーが存在しない場合は作成する.
-        Dim strDir As String = strPath
-        If (System.IO.Directory.Exists(strDir) = False) Then
-            MessageBox.Show("フォルダー[" & strDir & "]は存在しませんので，作成します。")
+        If (System.IO.Directory.Exists(strPath) = False) Then
+            MessageBox.Show("フォルダー[" & strPath & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(strPath)
         End If
 
@@ -1115,16 +1114,13 @@ Public Class Form25
     ''' file.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        ' ストリームリーダーを宣言.
-        Dim sr As System.IO.StreamReader = Nothing
         Dim strPath As String
         ' 読み込み先のフォルダー.
         strPath = System.IO.Path.GetFullPath(".\datar21\")
 
         ' 保存先のフォルダーが存在しない場合は作成する.
-        Dim strDir As String = strPath
-        If (System.IO.Directory.Exists(strDir) = False) Then
-            MessageBox.Show("フォルダー[" & strDir & "]は存在しませんので，作成します。")
+        If (System.IO.Directory.Exists(strPath) = False) Then
+            MessageBox.Show("フォルダー[" & strPath & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(strPath)
         End If
 
@@ -1148,16 +1144,13 @@ Public Class Form25
     ''' Does the same as ComboBox37_MouseMove.
     ''' </summary>
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        ' ストリームリーダーを宣言.
-        Dim sr As System.IO.StreamReader = Nothing
         Dim strPath As String
         ' 読み込み先のフォルダー.
         strPath = System.IO.Path.GetFullPath(".\datar21\")
 
         ' 保存先のフォルダーが存在しない場合は作成する.
-        Dim strDir As String = strPath
-        If (System.IO.Directory.Exists(strDir) = False) Then
-            MessageBox.Show("フォルダー[" & strDir & "]は存在しませんので，作成します。")
+        If (System.IO.Directory.Exists(strPath) = False) Then
+            MessageBox.Show("フォルダー[" & strPath & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(strPath)
         End If
 

@@ -1225,11 +1225,10 @@ Public Class Form35
         ' executable. The data folder therefore moves if the program is started from somewhere
         ' else.
         d = IO.Path.GetFullPath(".\datar31\")
-        Dim pathx = d
-        If System.IO.Directory.Exists(pathx) = False Then
+        If System.IO.Directory.Exists(d) = False Then
             '存在しない場合、すべてのディレクトリを作成します。
 
-            MessageBox.Show("フォルダー[" & pathx & "]は存在しませんので，作成します。")
+            MessageBox.Show("フォルダー[" & d & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(d)
         End If
 
@@ -1349,15 +1348,13 @@ Public Class Form35
     ''' it is missing. Both handlers fill both the save and the load boxes.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim sr As StreamReader = Nothing
         Dim d As String
         Dim files As String()
         d = IO.Path.GetFullPath(".\datar31\")
-        Dim pathx = d
-        If System.IO.Directory.Exists(pathx) = False Then
+        If System.IO.Directory.Exists(d) = False Then
             '存在しない場合、すべてのディレクトリを作成します。
 
-            MessageBox.Show("フォルダー[" & pathx & "]は存在しませんので，作成します。")
+            MessageBox.Show("フォルダー[" & d & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(d)
         End If
 
@@ -1381,16 +1378,14 @@ Public Class Form35
     ''' Same refresh as ComboBox37_MouseMove.
     ''' </summary>
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        Dim sr As StreamReader = Nothing
         Dim d As String
 
         Dim files As String()
         d = IO.Path.GetFullPath(".\datar31\")
-        Dim pathx = d
-        If System.IO.Directory.Exists(pathx) = False Then
+        If System.IO.Directory.Exists(d) = False Then
             '存在しない場合、すべてのディレクトリを作成します。
 
-            MessageBox.Show("フォルダー[" & pathx & "]は存在しませんので，作成します。")
+            MessageBox.Show("フォルダー[" & d & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(d)
         End If
 

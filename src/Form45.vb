@@ -1315,11 +1315,9 @@ Public Class Form45
         ' loading and both list refreshes use the same folder.
         Dim BaseDir As String = ".\datar41\"
         BaseDir = IO.Path.GetFullPath(BaseDir)
-        Dim i As String
-        i = BaseDir
         ' The folder is created before the name check, so it exists even when nothing is saved.
-        If System.IO.Directory.Exists(i) = False Then
-            MessageBox.Show("フォルダー[" & i & "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(BaseDir) = False Then
+            MessageBox.Show("フォルダー[" & BaseDir & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(BaseDir)
         End If
         If ComboBox37.Text = "" Then
@@ -1366,7 +1364,6 @@ Public Class Form45
         Dim sr As StreamReader = Nothing
         Dim BaseDir As String = ".\datar41\"
         BaseDir = IO.Path.GetFullPath(BaseDir)
-        Dim i As String
         If ComboBox38.Text = "" Then
             MessageBox.Show("ファイル名が選択されていません。")
             Exit Sub
@@ -1418,15 +1415,12 @@ Public Class Form45
     ''' data folder. A file saved a moment earlier appears without reopening the form.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim sr As StreamReader = Nothing
         Dim BaseDir As String = ".\datar41\"
         BaseDir = IO.Path.GetFullPath(BaseDir)
-        Dim i As String
-        i = BaseDir
         ' Creating the folder here keeps GetFiles from throwing on a missing directory. The
         ' message then appears on the first hover.
-        If System.IO.Directory.Exists(i) = False Then
-            MessageBox.Show("フォルダー[" & i & "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(BaseDir) = False Then
+            MessageBox.Show("フォルダー[" & BaseDir & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(BaseDir)
         End If
 
@@ -1452,15 +1446,10 @@ Public Class Form45
     ''' This does the same refresh as ComboBox37_MouseMove, triggered from the load-name box.
     ''' </summary>
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        Dim sr As StreamReader = Nothing
         Dim BaseDir As String = ".\datar41\"
-        Dim jj As Integer
-        Dim del As Integer
         BaseDir = IO.Path.GetFullPath(BaseDir)
-        Dim i As String
-        i = BaseDir
-        If System.IO.Directory.Exists(i) = False Then
-            MessageBox.Show("フォルダー[" & i & "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(BaseDir) = False Then
+            MessageBox.Show("フォルダー[" & BaseDir & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(BaseDir)
         End If
 

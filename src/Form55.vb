@@ -1211,14 +1211,13 @@ Public Class Form55
         Dim objWriter As StreamWriter = Nothing
         ' The folder is relative to the current working directory, not the program folder.
         ' GetFullPath keeps the trailing backslash, so the file name is appended directly.
-        Dim fileName As String = System.IO.Path.GetFullPath(".\datar51\")
-        Dim directoryName = fileName
+        Dim directoryName As String = System.IO.Path.GetFullPath(".\datar51\")
 
         If Not System.IO.Directory.Exists(directoryName) Then
             ' A missing folder is created after the user is told.
             MessageBox.Show("フォルダー[" & directoryName & "]は存在しませんので，作成します。")
             'フォルダの作成（ない場合）
-            System.IO.Directory.CreateDirectory(fileName)
+            System.IO.Directory.CreateDirectory(directoryName)
         End If
         ' Only an empty name is rejected; the name is appended to the folder path as typed.
         If ComboBox37.Text = "" Then
@@ -1226,7 +1225,7 @@ Public Class Form55
         Else
             Try
                 '書き込むファイルが既に存在している場合は、上書きする
-                objWriter = New StreamWriter(fileName + ComboBox37.Text, False, System.Text.Encoding.GetEncoding("shift_jis"))
+                objWriter = New StreamWriter(directoryName + ComboBox37.Text, False, System.Text.Encoding.GetEncoding("shift_jis"))
 
                 ' The file is a single line with no line break, and each of the 20 slot codes is
                 ' followed by a comma, e.g. "E1,E1,E1,E1,E2,...,E5,". Button9_Click reads the
@@ -1320,13 +1319,11 @@ Public Class Form55
     ''' folder first if it is missing. ComboBox38_MouseMove does the same.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim objReader As System.IO.StreamReader = Nothing
-        Dim Path As String = System.IO.Path.GetFullPath(".\datar51\")
-        Dim directoryName = Path
+        Dim directoryName As String = System.IO.Path.GetFullPath(".\datar51\")
         If Not System.IO.Directory.Exists(directoryName) Then
             MessageBox.Show("フォルダー[" & directoryName & "]は存在しませんので，作成します。")
             'フォルダの作成（ない場合）
-            System.IO.Directory.CreateDirectory(Path)
+            System.IO.Directory.CreateDirectory(directoryName)
         End If
 
         With Me.ComboBox37
@@ -1338,25 +1335,23 @@ Public Class Form55
         End With
 
         Dim fileName As String
-        For Each fileName In System.IO.Directory.GetFiles(Path)
+        For Each fileName In System.IO.Directory.GetFiles(directoryName)
             'ComboBoxのリストにファイル名称を追加
             Me.ComboBox37.Items.Add(System.IO.Path.GetFileName(fileName))
         Next fileName
         Dim fileName2 As String
-        For Each fileName2 In System.IO.Directory.GetFiles(Path)
+        For Each fileName2 In System.IO.Directory.GetFiles(directoryName)
             'ComboBoxのリストにファイル名称を追加
             Me.ComboBox38.Items.Add(System.IO.Path.GetFileName(fileName2))
         Next fileName2
     End Sub
 
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
-        Dim objReader As System.IO.StreamReader = Nothing
-        Dim Path As String = System.IO.Path.GetFullPath(".\datar51\")
-        Dim directoryName = Path
+        Dim directoryName As String = System.IO.Path.GetFullPath(".\datar51\")
         If Not System.IO.Directory.Exists(directoryName) Then
             MessageBox.Show("フォルダー[" & directoryName & "]は存在しませんので，作成します。")
             'フォルダの作成（ない場合）
-            System.IO.Directory.CreateDirectory(Path)
+            System.IO.Directory.CreateDirectory(directoryName)
         End If
 
         With Me.ComboBox37
@@ -1368,12 +1363,12 @@ Public Class Form55
         End With
 
         Dim fileName As String
-        For Each fileName In System.IO.Directory.GetFiles(Path)
+        For Each fileName In System.IO.Directory.GetFiles(directoryName)
             'ComboBoxのリストにファイル名称を追加
             Me.ComboBox37.Items.Add(System.IO.Path.GetFileName(fileName))
         Next fileName
         Dim fileName2 As String
-        For Each fileName2 In System.IO.Directory.GetFiles(Path)
+        For Each fileName2 In System.IO.Directory.GetFiles(directoryName)
             'ComboBoxのリストにファイル名称を追加
             Me.ComboBox38.Items.Add(System.IO.Path.GetFileName(fileName2))
         Next fileName2

@@ -1477,12 +1477,11 @@ Public Class Form65
         ' Save, load and both file lists all use this path. The trailing separator lets the file
         ' name be appended directly with &.
         Dim sPath = System.IO.Path.GetFullPath(".\datar61\")
-        Dim dirPath As String = sPath
         '指定されたフォルダが存在しない場合は作成する
-        If System.IO.Directory.Exists(dirPath) = False Then
+        If System.IO.Directory.Exists(sPath) = False Then
             ' The folder is created before the file name is checked, so an empty name still leaves
             ' the folder in place.
-            MessageBox.Show("フォルダー[" & dirPath & "]は存在しませんので，作成します。")
+            MessageBox.Show("フォルダー[" & sPath & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(sPath)
         End If
 
@@ -1602,14 +1601,12 @@ Public Class Form65
     ''' the same.
     ''' </summary>
     Private Sub ComboBox37_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox37.MouseMove
-        Dim sr As StreamReader = Nothing
         Dim sPath = System.IO.Path.GetFullPath(".\datar61\")
 
-        Dim dirPath As String = sPath
         ' Because the folder is created here, the message can appear as soon as the pointer passes
         ' over the box.
-        If System.IO.Directory.Exists(dirPath) = False Then
-            MessageBox.Show("フォルダー[" & dirPath & "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(sPath) = False Then
+            MessageBox.Show("フォルダー[" & sPath & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(sPath)
         End If
         With ComboBox37
@@ -1634,12 +1631,10 @@ Public Class Form65
 
     Private Sub ComboBox38_MouseMove(sender As Object, e As MouseEventArgs) Handles ComboBox38.MouseMove
 
-        Dim sr As StreamReader = Nothing
         Dim sPath = System.IO.Path.GetFullPath(".\datar61\")
 
-        Dim dirPath As String = sPath
-        If System.IO.Directory.Exists(dirPath) = False Then
-            MessageBox.Show("フォルダー[" & dirPath & "]は存在しませんので，作成します。")
+        If System.IO.Directory.Exists(sPath) = False Then
+            MessageBox.Show("フォルダー[" & sPath & "]は存在しませんので，作成します。")
             System.IO.Directory.CreateDirectory(sPath)
         End If
         With ComboBox37
