@@ -88,7 +88,7 @@ Public Class Form35
     ''' </summary>
     Sub gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim hankakux, zikan, x, y, sumi, syu, sokax, hankaku, buf1, buf2, x1 As Integer
-        Dim f, f1, f2, fow As String
+        Dim f, f1, f2 As String
         Dim fimg As New Bitmap(50, 100)
         Dim fg As Graphics = Graphics.FromImage(fimg)
 
@@ -477,7 +477,7 @@ Public Class Form35
     ''' </summary>
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim hankakux, zikan, x, y, sumi, syu, sokax, hankaku, buf1, buf2, x1 As Integer
-        Dim f, f1, f2, fow As String
+        Dim f, f1, f2 As String
         Dim fimg As New Bitmap(50, 100)
         Dim fg As Graphics = Graphics.FromImage(fimg)
 
@@ -797,10 +797,10 @@ Public Class Form35
     ''' </summary>
     Sub mon1()
         Dim buf2, buf3 As Integer
-        Dim f, buf, c, buf1, buf4, ff As String
+        Dim buf, buf1 As String
         Dim monn1, monn2, monn3, monn4 As String
         Dim s(4) As String
-        Dim kioks, fus As Boolean
+        Dim kioks As Boolean
         buf = ""
         buf3 = 20
 

@@ -107,9 +107,6 @@ Public Class Form45
         Dim ss3 As Integer
         Dim ss1 As String
         Dim ss2 As String
-        Dim ss11 As String
-        Dim ss22 As String
-        Dim ss33 As String
         Dim shobi As Integer
         Dim boshi As Integer
         Dim ss As Integer
@@ -503,9 +500,6 @@ Public Class Form45
         Dim ss3 As Integer
         Dim ss1 As String
         Dim ss2 As String
-        Dim ss11 As String
-        Dim ss22 As String
-        Dim ss33 As String
         Dim shobi As Integer
         Dim boshi As Integer
         Dim ss As Integer

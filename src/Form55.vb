@@ -107,18 +107,13 @@ Public Class Form55
         Dim x As Integer
         Dim n As Integer
         Dim kugiri As Integer
-        Dim c As Integer
         Dim lokori As Integer
-        Dim kugiri1 As Integer
-        Dim kugiri2 As Integer
         Dim kugiri3 As Integer
         Dim cut2 As Integer
         Dim kuri As Integer
         Dim fron As String
         Dim bak As String
-        Dim bakm As String
         Dim kara As Integer
-        Dim kara1 As String
         ' This is a scratch tile for the stretched brackets, reused by every bracket in the call.
         Dim ita As Bitmap = New Bitmap(50, 100)
         Dim itag As Graphics = Graphics.FromImage(ita)
@@ -432,18 +427,13 @@ Public Class Form55
         Dim x As Integer
         Dim n As Integer
         Dim kugiri As Integer
-        Dim c As Integer
         Dim lokori As Integer
-        Dim kugiri1 As Integer
-        Dim kugiri2 As Integer
         Dim kugiri3 As Integer
         Dim cut2 As Integer
         Dim kuri As Integer
         Dim fron As String
         Dim bak As String
-        Dim bakm As String
         Dim kara As Integer
-        Dim kara1 As String
         Dim ita As Bitmap = New Bitmap(50, 100)
         Dim itag As Graphics = Graphics.FromImage(ita)
         Dim itax As Integer
@@ -716,7 +706,6 @@ Public Class Form55
         Dim ddd As String
         Dim monk(4) As String
         Dim stud As String
-        Dim mo As String
         Dim kensh As Boolean
         moto = ""
         monn = 20

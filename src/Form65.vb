@@ -115,7 +115,6 @@ Public Class Form65
         Dim ax2 As Integer
         Dim ax3 As Integer
         Dim ax5 As Integer
-        Dim ax6 As Integer
         Dim ax7 As Integer
         Dim ibib As Bitmap
         Dim igib As Graphics
@@ -551,7 +550,6 @@ Public Class Form65
         Dim ax2 As Integer
         Dim ax3 As Integer
         Dim ax5 As Integer
-        Dim ax6 As Integer
         Dim ax7 As Integer
         Dim ibib As Bitmap
         Dim igib As Graphics
@@ -1537,7 +1535,6 @@ Public Class Form65
         Dim sr As StreamReader = Nothing
         Dim sPath = System.IO.Path.GetFullPath(".\datar61\")
         Dim line As String
-        Dim sary As String()
         Dim aKey As String()
 
         ' Unlike saving, loading does not create the folder. A missing folder or file is reported
