@@ -111,56 +111,56 @@ Public Class Form65
     ''' Everything else is drawn one character at a time.
     ''' </summary>
     Public Sub gyou2(xx As Integer, yy As Integer, st As String, su As Integer)
-        Dim ax1 As Integer
-        Dim ax2 As Integer
-        Dim ax3 As Integer
-        Dim ax5 As Integer
-        Dim ax7 As Integer
-        Dim ibib As Bitmap
-        Dim igib As Graphics
-        Dim ax8 As Integer
-        Dim ax9 As Integer
-        Dim ax10 As Integer
-        Dim ax11 As Integer
-        Dim ax12 As Integer
-        Dim ax13 As Integer
-        Dim ax141 As Integer
-        Dim ax15 As Integer
-        Dim ax4 As Integer
-        Dim ax51 As String
-        Dim ax52 As String
-        Dim ax161 As String
-        Dim ax162 As String
+        Dim xpl As Integer
+        Dim rei2 As Integer
+        Dim h As Integer
+        Dim rei3 As Integer
+        Dim rei As Integer
+        Dim canv As Bitmap
+        Dim cg As Graphics
+        Dim o As Integer
+        Dim l As Integer
+        Dim m As Integer
+        Dim f As Integer
+        Dim i As Integer
+        Dim k As Integer
+        Dim j As Integer
+        Dim n As Integer
+        Dim ia As Integer
+        Dim bu2 As String
+        Dim bu1 As String
+        Dim st1 As String
+        Dim st2 As String
         ' The scratch bitmap is used only for the stretched brackets.
-        ibib = New Bitmap(50, 100)
-        igib = Graphics.FromImage(ibib)
-        ax7 = 40
+        canv = New Bitmap(50, 100)
+        cg = Graphics.FromImage(canv)
+        rei = 40
         ' yy moves down 12 so that the numerator row (yy - 12) starts at the y passed in. Example:
         ' yy = 100 puts plain text at 112, numerators at 100, denominators at 123, and a wrapped
         ' line at 152.
         yy = 12 + yy
-        ax1 = 0
-        ax2 = 0
+        xpl = 0
+        rei2 = 0
         ' The bound is read once, so the loop runs as many passes as the original text had
         ' characters, even though some branches below remove several characters in one pass. The
         ' spaces those branches append keep the Remove(0, 1) at the end of each pass from running
         ' past the end. The extra passes draw those spaces.
-        For i As Integer = 1 To st.Length
+        For ib As Integer = 1 To st.Length
             ' Lower-case letters use the italic Times face and take 15 px, or 22 px for the wider
             ' m and w. Each counts one half-width unit toward wrapping.
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
-                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + ax1, yy - 6 + 2)
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + xpl, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
-                    ax1 = ax1 + 22
+                    xpl = xpl + 22
                 Else
-                    ax1 = ax1 + 15
+                    xpl = xpl + 15
                 End If
-                ax2 = ax2 + 1
+                rei2 = rei2 + 1
             Else
                 If Strings.Left(st, 1) = "~" Then
-                    g.DrawString("3", fntt, Brushes.Black, xx + ax1 + 3, yy)
-                    ax1 = ax1 + 12
-                    ax2 = ax2 + 1
+                    g.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy)
+                    xpl = xpl + 12
+                    rei2 = rei2 + 1
                 Else
 
                     ' "Í" and "Ì" draw "(" and ")" into the 50x100 scratch bitmap and paste it at
@@ -171,35 +171,35 @@ Public Class Form65
                     If Strings.Left(st, 1) = "Í" Then
 
 
-                        igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                        igib.DrawString("(", fnt, Brushes.Black, -7, 0)
-                        g.DrawImage(ibib, xx + ax1 + 5, yy - 12, 50, 200)
+                        cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                        cg.DrawString("(", fnt, Brushes.Black, -7, 0)
+                        g.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
 
 
-                        ax1 = ax1 + 11
-                        ax2 = ax2 + 1
+                        xpl = xpl + 11
+                        rei2 = rei2 + 1
                     Else
                         If Strings.Left(st, 1) = "Ì" Then
-                            igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                            igib.DrawString(")", fnt, Brushes.Black, -4, 0)
-                            g.DrawImage(ibib, xx + ax1 + 3, yy - 12, 50, 200)
-                            ax1 = ax1 + 14 - 5 + 3
-                            ax2 = ax2 + 1
+                            cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                            cg.DrawString(")", fnt, Brushes.Black, -4, 0)
+                            g.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                            xpl = xpl + 14 - 5 + 3
+                            rei2 = rei2 + 1
                         Else
                             ' "Ú" and "Ù" do the same for "{" and "}".
                             If Strings.Left(st, 1) = "Ú" Then
-                                igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                                igib.DrawString("{", fnt, Brushes.Black, -7, 0)
-                                g.DrawImage(ibib, xx + ax1 + 5, yy - 12, 50, 200)
-                                ax1 = ax1 + 11
-                                ax2 = ax2 + 1
+                                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                                cg.DrawString("{", fnt, Brushes.Black, -7, 0)
+                                g.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
+                                xpl = xpl + 11
+                                rei2 = rei2 + 1
                             Else
                                 If Strings.Left(st, 1) = "Ù" Then
-                                    igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                                    igib.DrawString("}", fnt, Brushes.Black, -4, 0)
-                                    g.DrawImage(ibib, xx + ax1 + 3, yy - 12, 50, 200)
-                                    ax1 = ax1 + 14 - 5 + 3
-                                    ax2 = ax2 + 1
+                                    cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                                    cg.DrawString("}", fnt, Brushes.Black, -4, 0)
+                                    g.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                                    xpl = xpl + 14 - 5 + 3
+                                    rei2 = rei2 + 1
                                 Else
                                     If Strings.Left(st, 1) = "&" Then
                                         ' For "&" the radicand runs up to the next "&". After this
@@ -209,22 +209,22 @@ Public Class Form65
                                         ' closing marker is required: without it IndexOf gives -1
                                         ' and Strings.Left throws on the negative length.
                                         st = st.Remove(0, 1) + "   "
-                                        ax3 = st.IndexOf("&")
-                                        ax51 = Strings.Left(st, ax3)
-                                        ax52 = ""
-                                        For ax4 = 1 To ax51.Length + 2
-                                            ax52 = ax52 + " "
+                                        h = st.IndexOf("&")
+                                        bu2 = Strings.Left(st, h)
+                                        bu1 = ""
+                                        For ia = 1 To bu2.Length + 2
+                                            bu1 = bu1 + " "
                                         Next
-                                        st = st.Remove(0, ax3) + ax52
-                                        g.DrawString("√", fnt, Brushes.Black, xx + ax1 + 3, yy)
-                                        g.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3 + 19, yy)
+                                        st = st.Remove(0, h) + bu1
+                                        g.DrawString("√", fnt, Brushes.Black, xx + xpl + 3, yy)
+                                        g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3 + 19, yy)
                                         ' The root is 24 px wide plus 16 px per radicand
                                         ' character, so "12" moves the pen 56 px and counts 3
                                         ' units. The overline covers only the last 16 px per
                                         ' character, which is the radicand.
-                                        ax1 = ax1 + ax51.Length * 16 + 24
-                                        ax2 = ax2 + ax51.Length + 1
-                                        g.DrawLine(pen1b, xx + ax1 - ax51.Length * 16, yy + 1, xx + ax1, yy + 1)
+                                        xpl = xpl + bu2.Length * 16 + 24
+                                        rei2 = rei2 + bu2.Length + 1
+                                        g.DrawLine(pen1b, xx + xpl - bu2.Length * 16, yy + 1, xx + xpl, yy + 1)
                                     Else
                                         ' "@" draws the text up to the next "@" in one call at 16
                                         ' px per character, without drawing the markers. As with
@@ -232,57 +232,57 @@ Public Class Form65
                                         ' removal and must be present.
                                         If Strings.Left(st, 1) = "@" Then
                                             st = st.Remove(0, 1) + "   "
-                                            ax3 = st.IndexOf("@")
-                                            ax51 = Strings.Left(st, ax3)
-                                            ax52 = ""
-                                            For ax4 = 1 To ax51.Length + 2
-                                                ax52 = ax52 + " "
+                                            h = st.IndexOf("@")
+                                            bu2 = Strings.Left(st, h)
+                                            bu1 = ""
+                                            For ia = 1 To bu2.Length + 2
+                                                bu1 = bu1 + " "
                                             Next
-                                            st = st.Remove(0, ax3) + ax52
-                                            g.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3, yy)
-                                            ax1 = ax1 + ax51.Length * 16
-                                            ax2 = ax2 + ax51.Length
+                                            st = st.Remove(0, h) + bu1
+                                            g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
+                                            xpl = xpl + bu2.Length * 16
+                                            rei2 = rei2 + bu2.Length
                                         Else
                                             ' "¢" works like "@" and also draws a 24x10 arc from
                                             ' 185 to 355 degrees, the upper half, over the text.
                                             If Strings.Left(st, 1) = "¢" Then
                                                 st = st.Remove(0, 1) + "   "
-                                                ax3 = st.IndexOf("¢")
-                                                ax51 = Strings.Left(st, ax3)
-                                                ax52 = ""
-                                                For ax4 = 1 To ax51.Length + 2
-                                                    ax52 = ax52 + " "
+                                                h = st.IndexOf("¢")
+                                                bu2 = Strings.Left(st, h)
+                                                bu1 = ""
+                                                For ia = 1 To bu2.Length + 2
+                                                    bu1 = bu1 + " "
                                                 Next
-                                                st = st.Remove(0, ax3) + ax52
-                                                g.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3, yy)
-                                                ax1 = ax1 + ax51.Length * 16
-                                                ax2 = ax2 + ax51.Length
-                                                g.DrawArc(pen1b, xx + ax1 - ax51.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                st = st.Remove(0, h) + bu1
+                                                g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
+                                                xpl = xpl + bu2.Length * 16
+                                                rei2 = rei2 + bu2.Length
+                                                g.DrawArc(pen1b, xx + xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 ' "Æ" stacks "+" over "-" in one 17 px cell.
                                                 If Strings.Left(st, 1) = "Æ" Then
-                                                    g.DrawString("+", fnt, Brushes.Black, xx + ax1 + 3, yy - 2)
-                                                    g.DrawString("-", fnt, Brushes.Black, xx + ax1 + 3, yy + 8)
-                                                    ax1 = ax1 + 17
-                                                    ax2 = ax2 + 1
+                                                    g.DrawString("+", fnt, Brushes.Black, xx + xpl + 3, yy - 2)
+                                                    g.DrawString("-", fnt, Brushes.Black, xx + xpl + 3, yy + 8)
+                                                    xpl = xpl + 17
+                                                    rei2 = rei2 + 1
                                                 Else
                                                     ' "^" and "~" draw a small 2 or 3 at the text line's
                                                     ' own height, while "Ò" and "Ó" draw them 12 px
                                                     ' higher. Each takes 12 px and one unit.
                                                     If Strings.Left(st, 1) = "^" Then
-                                                        g.DrawString("2", fntt, Brushes.Black, xx + ax1 + 3, yy)
-                                                        ax1 = ax1 + 12
-                                                        ax2 = ax2 + 1
+                                                        g.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy)
+                                                        xpl = xpl + 12
+                                                        rei2 = rei2 + 1
                                                     Else
                                                         If Strings.Left(st, 1) = "Ò" Then
-                                                            g.DrawString("2", fntt, Brushes.Black, xx + ax1 + 3, yy - 12)
-                                                            ax1 = ax1 + 12
-                                                            ax2 = ax2 + 1
+                                                            g.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                                                            xpl = xpl + 12
+                                                            rei2 = rei2 + 1
                                                         Else
                                                             If Strings.Left(st, 1) = "Ó" Then
-                                                                g.DrawString("3", fntt, Brushes.Black, xx + ax1 + 3, yy - 12)
-                                                                ax1 = ax1 + 12
-                                                                ax2 = ax2 + 1
+                                                                g.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                                                                xpl = xpl + 12
+                                                                rei2 = rei2 + 1
                                                             Else
                                                                 ' "#" starts a fraction written as
                                                                 ' #numerator/denominator#. The numerator ends at the
@@ -293,208 +293,208 @@ Public Class Form65
                                                                 ' taken here.
                                                                 If Strings.Left(st, 1) = "#" Then
                                                                     st = st.Remove(0, 1) + "  "
-                                                                    ax3 = st.IndexOf("/")
-                                                                    ax161 = Strings.Left(st, ax3)
-                                                                    st = st.Remove(0, ax3 + 1) + "                   　  "
-                                                                    ax3 = st.IndexOf("#")
-                                                                    ax162 = Strings.Left(st, ax3)
-                                                                    st = st.Remove(0, ax3) + "                    　 "
+                                                                    h = st.IndexOf("/")
+                                                                    st1 = Strings.Left(st, h)
+                                                                    st = st.Remove(0, h + 1) + "                   　  "
+                                                                    h = st.IndexOf("#")
+                                                                    st2 = Strings.Left(st, h)
+                                                                    st = st.Remove(0, h) + "                    　 "
                                                                     ' Every fraction gets a 2 px lead-in, including the
                                                                     ' plain 0 and the inline cases.
-                                                                    ax1 = ax1 + 2
+                                                                    xpl = xpl + 2
                                                                     ' A numerator of exactly "0" is drawn as a plain 0,
                                                                     ' and a denominator of exactly "1" as the numerator
                                                                     ' alone. Both stay on the text line. Anything else
                                                                     ' is stacked.
-                                                                    If ax161 = "0" Then
-                                                                        g.DrawString("0", fnt, Brushes.Black, xx + ax1, yy)
-                                                                        ax1 = ax1 + 15
-                                                                        ax2 = ax2 + 1
+                                                                    If st1 = "0" Then
+                                                                        g.DrawString("0", fnt, Brushes.Black, xx + xpl, yy)
+                                                                        xpl = xpl + 15
+                                                                        rei2 = rei2 + 1
                                                                     Else
-                                                                        If ax162 = "1" Then
-                                                                            g.DrawString(ax161, fnt, Brushes.Black, xx + ax1, yy)
-                                                                            ax1 = ax1 + ax161.Length * 15
-                                                                            ax2 = ax2 + ax161.Length
+                                                                        If st2 = "1" Then
+                                                                            g.DrawString(st1, fnt, Brushes.Black, xx + xpl, yy)
+                                                                            xpl = xpl + st1.Length * 15
+                                                                            rei2 = rei2 + st1.Length
                                                                         Else
 
                                                                             ' In the stacked form the numerator sits at yy - 12,
                                                                             ' the denominator at yy + 11 and the bar at yy + 13.
-                                                                            ' ax8 shifts the shorter part right by 7 px for each
+                                                                            ' o shifts the shorter part right by 7 px for each
                                                                             ' character of difference so it sits centred.
-                                                                            If ax161.Length < ax162.Length Then
+                                                                            If st1.Length < st2.Length Then
 
-                                                                                ' Here the numerator is the shorter part, so ax8
-                                                                                ' moves the numerator. Example: #1/12# gives ax8 = 7
-                                                                                ' and ax9 = 2 * 13 + 5 = 31. The bar runs from +5 to
+                                                                                ' Here the numerator is the shorter part, so o
+                                                                                ' moves the numerator. Example: #1/12# gives o = 7
+                                                                                ' and l = 2 * 13 + 5 = 31. The bar runs from +5 to
                                                                                 ' +44, and the pen moves 31 + 12 = 43 px after the 2
                                                                                 ' px lead-in.
-                                                                                ax8 = (ax162.Length - ax161.Length) * 7
-                                                                                ax10 = xx + ax1 + 5
-                                                                                ax11 = 0
-                                                                                ax12 = 0
-                                                                                ax13 = 0
-                                                                                ax15 = 0
-                                                                                ax141 = 0
-                                                                                For i115 = 0 To ax161.Length - 1
+                                                                                o = (st2.Length - st1.Length) * 7
+                                                                                m = xx + xpl + 5
+                                                                                f = 0
+                                                                                i = 0
+                                                                                k = 0
+                                                                                n = 0
+                                                                                j = 0
+                                                                                For ic = 0 To st1.Length - 1
 
-                                                                                    If ax161.Substring(i115, 1) = "√" Then
+                                                                                    If st1.Substring(ic, 1) = "√" Then
 
 
-                                                                                        g.DrawString("√", fnt, Brushes.Black, ax10, yy - 12)
-                                                                                        ax12 = ax10 + 15 + 5
-                                                                                        ax10 = ax10 + 15 + 2
-                                                                                        ax11 = 6
-                                                                                        ax15 = 2
+                                                                                        g.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                                                                                        i = m + 15 + 5
+                                                                                        m = m + 15 + 2
+                                                                                        f = 6
+                                                                                        n = 2
                                                                                     Else
-                                                                                        If ax161.Substring(i115, 1) = "Æ" Then
-                                                                                            g.DrawString("+", fnt, Brushes.Black, ax10 + ax8, yy - 14)
-                                                                                            g.DrawString("-", fnt, Brushes.Black, ax10 + ax8, yy - 4)
-                                                                                            ax10 = ax10 + 14
+                                                                                        If st1.Substring(ic, 1) = "Æ" Then
+                                                                                            g.DrawString("+", fnt, Brushes.Black, m + o, yy - 14)
+                                                                                            g.DrawString("-", fnt, Brushes.Black, m + o, yy - 4)
+                                                                                            m = m + 14
                                                                                         Else
 
-                                                                                            If ax161.Substring(i115, 1) = "^" Then
-                                                                                                g.DrawString("2", fntt, Brushes.Black, ax10 + ax8 + 4, yy - 12)
-                                                                                                ax10 = ax10 + 10
+                                                                                            If st1.Substring(ic, 1) = "^" Then
+                                                                                                g.DrawString("2", fntt, Brushes.Black, m + o + 4, yy - 12)
+                                                                                                m = m + 10
                                                                                             Else
-                                                                                                If ax161.Substring(i115, 1) >= "a" And ax161.Substring(i115, 1) <= "z" Then
-                                                                                                    g.DrawString(ax161.Substring(i115, 1), fntcc, Brushes.Black, ax10 + ax8, yy - 12 - 5 + 2)
+                                                                                                If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                                                                                                    g.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m + o, yy - 12 - 5 + 2)
                                                                                                 Else
-                                                                                                    g.DrawString(ax161.Substring(i115, 1), fnt, Brushes.Black, ax10 + ax8, yy - 12)
+                                                                                                    g.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m + o, yy - 12)
                                                                                                 End If
-                                                                                                ax10 = ax10 + 14
+                                                                                                m = m + 14
                                                                                             End If
                                                                                         End If
                                                                                     End If
-                                                                                    If ax11 = 6 Then
-                                                                                        If ax161.Substring(i115, 1) = "+" Or ax161.Substring(i115, 1) = "-" Then
+                                                                                    If f = 6 Then
+                                                                                        If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
 
-                                                                                            ax141 = ax10 + 5 - 14
+                                                                                            j = m + 5 - 14
                                                                                         End If
                                                                                     End If
                                                                                 Next
                                                                                 ' Denominator characters are placed 15 px apart from
                                                                                 ' the fraction's left edge. The denominator is the
                                                                                 ' longer part here, so it is not shifted.
-                                                                                For i4 = 0 To ax162.Length - 1
-                                                                                    If ax162.Substring(i4, 1) >= "a" And ax162.Substring(i4, 1) <= "z" Then
-                                                                                        g.DrawString(ax162.Substring(i4, 1), fntcc, Brushes.Black, xx + ax1 + 5 + 15 * i4, 23 + yy - 12 - 5 + 2)
+                                                                                For ic = 0 To st2.Length - 1
+                                                                                    If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                                                                                        g.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12 - 5 + 2)
                                                                                     Else
-                                                                                        g.DrawString(ax162.Substring(i4, 1), fnt, Brushes.Black, xx + ax1 + 5 + 15 * i4, 23 + yy - 12)
+                                                                                        g.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12)
                                                                                     End If
 
                                                                                 Next
-                                                                                ax9 = ax162.Length * 13 + 5
-                                                                                g.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 13, 25 + yy - 12)
-                                                                                ax1 = ax1 + ax9 + 7 + 5
-                                                                                ax2 = ax2 + ax162.Length + 1
+                                                                                l = st2.Length * 13 + 5
+                                                                                g.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 13, 25 + yy - 12)
+                                                                                xpl = xpl + l + 7 + 5
+                                                                                rei2 = rei2 + st2.Length + 1
 
                                                                             Else
-                                                                                ' Here the numerator is at least as long, so ax8
+                                                                                ' Here the numerator is at least as long, so o
                                                                                 ' moves the denominator instead. The width comes
-                                                                                ' from the numerator: ax9 = length * 14 + 5, plus
-                                                                                ' ax11 = 6 when it holds a root. Example: #12/5#
-                                                                                ' gives ax8 = 7 and ax9 = 33, and the pen moves 33 +
+                                                                                ' from the numerator: l = length * 14 + 5, plus
+                                                                                ' f = 6 when it holds a root. Example: #12/5#
+                                                                                ' gives o = 7 and l = 33, and the pen moves 33 +
                                                                                 ' 7 + 5 - 5 = 40 px.
-                                                                                ax8 = (ax161.Length - ax162.Length) * 7
-                                                                                ax10 = xx + ax1 + 5
-                                                                                ax11 = 0
-                                                                                ax12 = 0
-                                                                                ax13 = 0
-                                                                                ax15 = 0
-                                                                                ax141 = 0
-                                                                                For i15 = 0 To ax161.Length - 1
-                                                                                    ' A √ inside a numerator sets ax11 (6 px of extra
-                                                                                    ' width), ax15 (a 2 px shift for the denominator)
-                                                                                    ' and ax12, where the overline drawn after the loop
+                                                                                o = (st1.Length - st2.Length) * 7
+                                                                                m = xx + xpl + 5
+                                                                                f = 0
+                                                                                i = 0
+                                                                                k = 0
+                                                                                n = 0
+                                                                                j = 0
+                                                                                For ic = 0 To st1.Length - 1
+                                                                                    ' A √ inside a numerator sets f (6 px of extra
+                                                                                    ' width), n (a 2 px shift for the denominator)
+                                                                                    ' and i, where the overline drawn after the loop
                                                                                     ' starts.
-                                                                                    If ax161.Substring(i15, 1) = "√" Then
-                                                                                        g.DrawString("√", fnt, Brushes.Black, ax10, yy - 12)
-                                                                                        ax12 = ax10 + 15 + 5
-                                                                                        ax10 = ax10 + 15 + 2
-                                                                                        ax11 = 6
-                                                                                        ax15 = 2
+                                                                                    If st1.Substring(ic, 1) = "√" Then
+                                                                                        g.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                                                                                        i = m + 15 + 5
+                                                                                        m = m + 15 + 2
+                                                                                        f = 6
+                                                                                        n = 2
                                                                                     Else
-                                                                                        If ax161.Substring(i15, 1) = "Æ" Then
+                                                                                        If st1.Substring(ic, 1) = "Æ" Then
 
-                                                                                            g.DrawString("+", fnt, Brushes.Black, ax10, yy - 14)
-                                                                                            g.DrawString("-", fnt, Brushes.Black, ax10, yy - 4)
-                                                                                            ax10 = ax10 + 14
+                                                                                            g.DrawString("+", fnt, Brushes.Black, m, yy - 14)
+                                                                                            g.DrawString("-", fnt, Brushes.Black, m, yy - 4)
+                                                                                            m = m + 14
                                                                                         Else
-                                                                                            If ax161.Substring(i15, 1) = "^" Then
+                                                                                            If st1.Substring(ic, 1) = "^" Then
 
-                                                                                                g.DrawString("2", fntt, Brushes.Black, ax10 + 4, yy - 12)
-                                                                                                ax10 = ax10 + 10
+                                                                                                g.DrawString("2", fntt, Brushes.Black, m + 4, yy - 12)
+                                                                                                m = m + 10
 
                                                                                             Else
-                                                                                                If ax161.Substring(i15, 1) >= "a" And ax161.Substring(i15, 1) <= "z" Then
-                                                                                                    g.DrawString(ax161.Substring(i15, 1), fntcc, Brushes.Black, ax10, yy - 12 - 5 + 2)
+                                                                                                If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                                                                                                    g.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m, yy - 12 - 5 + 2)
                                                                                                 Else
-                                                                                                    g.DrawString(ax161.Substring(i15, 1), fnt, Brushes.Black, ax10, yy - 12)
+                                                                                                    g.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m, yy - 12)
 
                                                                                                 End If
-                                                                                                ax10 = ax10 + 14
+                                                                                                m = m + 14
                                                                                             End If
                                                                                         End If
                                                                                     End If
                                                                                     ' After a root, a "+" or "-" marks where the
-                                                                                    ' radicand stops. ax141 is set at that sign, so the
+                                                                                    ' radicand stops. j is set at that sign, so the
                                                                                     ' overline ends there instead of at the end of the
                                                                                     ' numerator.
-                                                                                    If ax11 = 6 Then
-                                                                                        If ax161.Substring(i15, 1) = "+" Or ax161.Substring(i15, 1) = "-" Then
+                                                                                    If f = 6 Then
+                                                                                        If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
 
-                                                                                            ax141 = ax10 + 5 - 14
+                                                                                            j = m + 5 - 14
                                                                                         End If
                                                                                     End If
                                                                                 Next
-                                                                                ' ax13 is past every position ax141 can take, so the
-                                                                                ' overline runs from ax12 to the sign when a sign
+                                                                                ' k is past every position j can take, so the
+                                                                                ' overline runs from i to the sign when a sign
                                                                                 ' followed the root, and to the numerator's right
                                                                                 ' edge otherwise.
-                                                                                If ax11 = 6 Then
-                                                                                    ax13 = ax10 + 5
-                                                                                    If ax13 > ax141 And ax141 > 0 Then
-                                                                                        g.DrawLine(pen1b, ax12, yy - 11, ax141, yy - 11)
+                                                                                If f = 6 Then
+                                                                                    k = m + 5
+                                                                                    If k > j And j > 0 Then
+                                                                                        g.DrawLine(pen1b, i, yy - 11, j, yy - 11)
                                                                                     Else
-                                                                                        g.DrawLine(pen1b, ax12, yy - 11, ax13, yy - 11)
+                                                                                        g.DrawLine(pen1b, i, yy - 11, k, yy - 11)
                                                                                     End If
                                                                                 End If
-                                                                                ' Here the denominator is shifted by ax8 and, after
-                                                                                ' a root, by 2 px more (ax15).
-                                                                                For i4 = 0 To ax162.Length - 1
-                                                                                    If ax162.Substring(i4, 1) >= "a" And ax162.Substring(i4, 1) <= "z" Then
-                                                                                        g.DrawString(ax162.Substring(i4, 1), fntcc, Brushes.Black, xx + ax1 + 5 + ax8 + ax15 + 15 * i4, 23 + yy - 12 - 5 + 2)
+                                                                                ' Here the denominator is shifted by o and, after
+                                                                                ' a root, by 2 px more (n).
+                                                                                For ic = 0 To st2.Length - 1
+                                                                                    If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                                                                                        g.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12 - 5 + 2)
                                                                                     Else
-                                                                                        g.DrawString(ax162.Substring(i4, 1), fnt, Brushes.Black, xx + ax1 + 5 + ax8 + ax15 + 15 * i4, 23 + yy - 12)
+                                                                                        g.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12)
                                                                                     End If
                                                                                 Next
-                                                                                ax9 = ax161.Length * 14 + 5
-                                                                                g.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 7 + ax11, 25 + yy - 12)
-                                                                                ax1 = ax1 + ax9 + 7 + 5 + ax11 - 5
-                                                                                ax2 = ax2 + ax161.Length + 1
+                                                                                l = st1.Length * 14 + 5
+                                                                                g.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 7 + f, 25 + yy - 12)
+                                                                                xpl = xpl + l + 7 + 5 + f - 5
+                                                                                rei2 = rei2 + st1.Length + 1
                                                                             End If
 
                                                                         End If
 
                                                                     End If
                                                                 Else
-                                                                    g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + ax1, yy)
+                                                                    g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + xpl, yy)
                                                                     ' Length equal to LenB means the character takes one
                                                                     ' Shift_JIS byte, which gives 14 px and one unit.
                                                                     ' Any other character takes 28 px and two units. "°"
                                                                     ' is drawn narrower at 12 px but still counts two
                                                                     ' units.
                                                                     If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
-                                                                        ax1 = ax1 + 14
-                                                                        ax2 = ax2 + 1
+                                                                        xpl = xpl + 14
+                                                                        rei2 = rei2 + 1
                                                                     Else
                                                                         If Strings.Left(st, 1) = "°" Then
-                                                                            ax1 = ax1 + 12
+                                                                            xpl = xpl + 12
                                                                         Else
 
-                                                                            ax1 = ax1 + 28
+                                                                            xpl = xpl + 28
                                                                         End If
-                                                                        ax2 = ax2 + 2
+                                                                        rei2 = rei2 + 2
                                                                     End If
 
                                                                 End If
@@ -517,337 +517,337 @@ Public Class Form65
                 End If
 
             End If
-            ' ax2 counts half-width units, so su is the line width in full-width characters. ax1 >
+            ' rei2 counts half-width units, so su is the line width in full-width characters. xpl >
             ' 27 * su is a pixel cap for runs of wide glyphs. Example: su = 20 wraps after 40
-            ' units or once past 540 px. The next line starts ax7 = 40 px lower.
-            If ax2 >= (su * 2) Or ax1 > (27 * su) Then
+            ' units or once past 540 px. The next line starts rei = 40 px lower.
+            If rei2 >= (su * 2) Or xpl > (27 * su) Then
 
                 ' Punctuation that would begin the next line is drawn at the end of this one
                 ' instead. Mid(st, 2, 1) is the character after the current one. The Remove here
                 ' drops the current character and the Remove below drops the punctuation, so it is
                 ' not drawn twice.
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
-                    g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + ax1, yy)
+                    g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + xpl, yy)
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
-                ax5 = ax1
-                ax2 = 0
-                yy = yy + ax7
-                ax1 = 0
+                rei3 = xpl
+                rei2 = 0
+                yy = yy + rei
+                xpl = 0
             End If
             st = st.Remove(0, 1)
         Next
-        igib.Dispose()
-        ibib.Dispose()
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Follows the same token rules and spacing as gyou2 but draws on g3, the 230x600 img3. A
     ''' layout change made in one method does not reach the other.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
-        Dim ax1 As Integer
-        Dim ax2 As Integer
-        Dim ax3 As Integer
-        Dim ax5 As Integer
-        Dim ax7 As Integer
-        Dim ibib As Bitmap
-        Dim igib As Graphics
-        Dim ax8 As Integer
-        Dim ax9 As Integer
-        Dim ax10 As Integer
-        Dim ax11 As Integer
-        Dim ax12 As Integer
-        Dim ax13 As Integer
-        Dim ax141 As Integer
-        Dim ax15 As Integer
-        Dim ax4 As Integer
-        Dim ax51 As String
-        Dim ax52 As String
-        Dim ax161 As String
-        Dim ax162 As String
-        ibib = New Bitmap(50, 100)
-        igib = Graphics.FromImage(ibib)
-        ax7 = 40
+        Dim xpl As Integer
+        Dim rei2 As Integer
+        Dim h As Integer
+        Dim rei3 As Integer
+        Dim rei As Integer
+        Dim canv As Bitmap
+        Dim cg As Graphics
+        Dim o As Integer
+        Dim l As Integer
+        Dim m As Integer
+        Dim f As Integer
+        Dim i As Integer
+        Dim k As Integer
+        Dim j As Integer
+        Dim n As Integer
+        Dim ia As Integer
+        Dim bu2 As String
+        Dim bu1 As String
+        Dim st1 As String
+        Dim st2 As String
+        canv = New Bitmap(50, 100)
+        cg = Graphics.FromImage(canv)
+        rei = 40
         yy = 12 + yy
-        ax1 = 0
-        ax2 = 0
+        xpl = 0
+        rei2 = 0
         ' As in gyou2, the pass count is fixed at the original length, and padding keeps the
         ' removals in range.
-        For i As Integer = 1 To st.Length
+        For ib As Integer = 1 To st.Length
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
-                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + ax1, yy - 6 + 2)
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + xpl, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
-                    ax1 = ax1 + 22
+                    xpl = xpl + 22
                 Else
-                    ax1 = ax1 + 15
+                    xpl = xpl + 15
                 End If
-                ax2 = ax2 + 1
+                rei2 = rei2 + 1
             Else
                 If Strings.Left(st, 1) = "~" Then
-                    g3.DrawString("3", fntt, Brushes.Black, xx + ax1 + 3, yy)
-                    ax1 = ax1 + 12
-                    ax2 = ax2 + 1
+                    g3.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy)
+                    xpl = xpl + 12
+                    rei2 = rei2 + 1
                 Else
 
                     If Strings.Left(st, 1) = "Í" Then
 
 
-                        igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                        igib.DrawString("(", fnt, Brushes.Black, -7, 0)
-                        g3.DrawImage(ibib, xx + ax1 + 5, yy - 12, 50, 200)
+                        cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                        cg.DrawString("(", fnt, Brushes.Black, -7, 0)
+                        g3.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
 
 
-                        ax1 = ax1 + 11
-                        ax2 = ax2 + 1
+                        xpl = xpl + 11
+                        rei2 = rei2 + 1
                     Else
                         If Strings.Left(st, 1) = "Ì" Then
-                            igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                            igib.DrawString(")", fnt, Brushes.Black, -4, 0)
-                            g3.DrawImage(ibib, xx + ax1 + 3, yy - 12, 50, 200)
-                            ax1 = ax1 + 14 - 5 + 3
-                            ax2 = ax2 + 1
+                            cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                            cg.DrawString(")", fnt, Brushes.Black, -4, 0)
+                            g3.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                            xpl = xpl + 14 - 5 + 3
+                            rei2 = rei2 + 1
                         Else
                             If Strings.Left(st, 1) = "Ú" Then
-                                igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                                igib.DrawString("{", fnt, Brushes.Black, -7, 0)
-                                g3.DrawImage(ibib, xx + ax1 + 5, yy - 12, 50, 200)
-                                ax1 = ax1 + 11
-                                ax2 = ax2 + 1
+                                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                                cg.DrawString("{", fnt, Brushes.Black, -7, 0)
+                                g3.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
+                                xpl = xpl + 11
+                                rei2 = rei2 + 1
                             Else
                                 If Strings.Left(st, 1) = "Ù" Then
-                                    igib.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                                    igib.DrawString("}", fnt, Brushes.Black, -4, 0)
-                                    g3.DrawImage(ibib, xx + ax1 + 3, yy - 12, 50, 200)
-                                    ax1 = ax1 + 14 - 5 + 3
-                                    ax2 = ax2 + 1
+                                    cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                                    cg.DrawString("}", fnt, Brushes.Black, -4, 0)
+                                    g3.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                                    xpl = xpl + 14 - 5 + 3
+                                    rei2 = rei2 + 1
                                 Else
                                     If Strings.Left(st, 1) = "&" Then
                                         ' The closing "&" must be present, as in gyou2.
                                         st = st.Remove(0, 1) + "   "
-                                        ax3 = st.IndexOf("&")
-                                        ax51 = Strings.Left(st, ax3)
-                                        ax52 = ""
-                                        For ax4 = 1 To ax51.Length + 2
-                                            ax52 = ax52 + " "
+                                        h = st.IndexOf("&")
+                                        bu2 = Strings.Left(st, h)
+                                        bu1 = ""
+                                        For ia = 1 To bu2.Length + 2
+                                            bu1 = bu1 + " "
                                         Next
-                                        st = st.Remove(0, ax3) + ax52
-                                        g3.DrawString("√", fnt, Brushes.Black, xx + ax1 + 3, yy)
-                                        g3.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3 + 19, yy)
-                                        ax1 = ax1 + ax51.Length * 16 + 24
-                                        ax2 = ax2 + ax51.Length + 1
-                                        g3.DrawLine(pen1b, xx + ax1 - ax51.Length * 16, yy + 1, xx + ax1, yy + 1)
+                                        st = st.Remove(0, h) + bu1
+                                        g3.DrawString("√", fnt, Brushes.Black, xx + xpl + 3, yy)
+                                        g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3 + 19, yy)
+                                        xpl = xpl + bu2.Length * 16 + 24
+                                        rei2 = rei2 + bu2.Length + 1
+                                        g3.DrawLine(pen1b, xx + xpl - bu2.Length * 16, yy + 1, xx + xpl, yy + 1)
                                     Else
                                         If Strings.Left(st, 1) = "@" Then
                                             st = st.Remove(0, 1) + "   "
-                                            ax3 = st.IndexOf("@")
-                                            ax51 = Strings.Left(st, ax3)
-                                            ax52 = ""
-                                            For ax4 = 1 To ax51.Length + 2
-                                                ax52 = ax52 + " "
+                                            h = st.IndexOf("@")
+                                            bu2 = Strings.Left(st, h)
+                                            bu1 = ""
+                                            For ia = 1 To bu2.Length + 2
+                                                bu1 = bu1 + " "
                                             Next
-                                            st = st.Remove(0, ax3) + ax52
-                                            g3.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3, yy)
-                                            ax1 = ax1 + ax51.Length * 16
-                                            ax2 = ax2 + ax51.Length
+                                            st = st.Remove(0, h) + bu1
+                                            g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
+                                            xpl = xpl + bu2.Length * 16
+                                            rei2 = rei2 + bu2.Length
                                         Else
                                             If Strings.Left(st, 1) = "¢" Then
                                                 st = st.Remove(0, 1) + "   "
-                                                ax3 = st.IndexOf("¢")
-                                                ax51 = Strings.Left(st, ax3)
-                                                ax52 = ""
-                                                For ax4 = 1 To ax51.Length + 2
-                                                    ax52 = ax52 + " "
+                                                h = st.IndexOf("¢")
+                                                bu2 = Strings.Left(st, h)
+                                                bu1 = ""
+                                                For ia = 1 To bu2.Length + 2
+                                                    bu1 = bu1 + " "
                                                 Next
-                                                st = st.Remove(0, ax3) + ax52
-                                                g3.DrawString(ax51, fnt, Brushes.Black, xx + ax1 + 3, yy)
-                                                ax1 = ax1 + ax51.Length * 16
-                                                ax2 = ax2 + ax51.Length
-                                                g3.DrawArc(pen1b, xx + ax1 - ax51.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                st = st.Remove(0, h) + bu1
+                                                g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
+                                                xpl = xpl + bu2.Length * 16
+                                                rei2 = rei2 + bu2.Length
+                                                g3.DrawArc(pen1b, xx + xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
-                                                    g3.DrawString("+", fnt, Brushes.Black, xx + ax1 + 3, yy - 2)
-                                                    g3.DrawString("-", fnt, Brushes.Black, xx + ax1 + 3, yy + 8)
-                                                    ax1 = ax1 + 17
-                                                    ax2 = ax2 + 1
+                                                    g3.DrawString("+", fnt, Brushes.Black, xx + xpl + 3, yy - 2)
+                                                    g3.DrawString("-", fnt, Brushes.Black, xx + xpl + 3, yy + 8)
+                                                    xpl = xpl + 17
+                                                    rei2 = rei2 + 1
                                                 Else
                                                     If Strings.Left(st, 1) = "^" Then
-                                                        g3.DrawString("2", fntt, Brushes.Black, xx + ax1 + 3, yy)
-                                                        ax1 = ax1 + 12
-                                                        ax2 = ax2 + 1
+                                                        g3.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy)
+                                                        xpl = xpl + 12
+                                                        rei2 = rei2 + 1
                                                     Else
                                                         If Strings.Left(st, 1) = "Ò" Then
-                                                            g3.DrawString("2", fntt, Brushes.Black, xx + ax1 + 3, yy - 12)
-                                                            ax1 = ax1 + 12
-                                                            ax2 = ax2 + 1
+                                                            g3.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                                                            xpl = xpl + 12
+                                                            rei2 = rei2 + 1
                                                         Else
                                                             If Strings.Left(st, 1) = "Ó" Then
-                                                                g3.DrawString("3", fntt, Brushes.Black, xx + ax1 + 3, yy - 12)
-                                                                ax1 = ax1 + 12
-                                                                ax2 = ax2 + 1
+                                                                g3.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                                                                xpl = xpl + 12
+                                                                rei2 = rei2 + 1
                                                             Else
                                                                 ' Requires both "/" and a closing "#", as in gyou2.
                                                                 If Strings.Left(st, 1) = "#" Then
                                                                     st = st.Remove(0, 1) + "  "
-                                                                    ax3 = st.IndexOf("/")
-                                                                    ax161 = Strings.Left(st, ax3)
-                                                                    st = st.Remove(0, ax3 + 1) + "                   　  "
-                                                                    ax3 = st.IndexOf("#")
-                                                                    ax162 = Strings.Left(st, ax3)
-                                                                    st = st.Remove(0, ax3) + "                    　 "
-                                                                    ax1 = ax1 + 2
-                                                                    If ax161 = "0" Then
-                                                                        g3.DrawString("0", fnt, Brushes.Black, xx + ax1, yy)
-                                                                        ax1 = ax1 + 15
-                                                                        ax2 = ax2 + 1
+                                                                    h = st.IndexOf("/")
+                                                                    st1 = Strings.Left(st, h)
+                                                                    st = st.Remove(0, h + 1) + "                   　  "
+                                                                    h = st.IndexOf("#")
+                                                                    st2 = Strings.Left(st, h)
+                                                                    st = st.Remove(0, h) + "                    　 "
+                                                                    xpl = xpl + 2
+                                                                    If st1 = "0" Then
+                                                                        g3.DrawString("0", fnt, Brushes.Black, xx + xpl, yy)
+                                                                        xpl = xpl + 15
+                                                                        rei2 = rei2 + 1
                                                                     Else
-                                                                        If ax162 = "1" Then
-                                                                            g3.DrawString(ax161, fnt, Brushes.Black, xx + ax1, yy)
-                                                                            ax1 = ax1 + ax161.Length * 15
-                                                                            ax2 = ax2 + ax161.Length
+                                                                        If st2 = "1" Then
+                                                                            g3.DrawString(st1, fnt, Brushes.Black, xx + xpl, yy)
+                                                                            xpl = xpl + st1.Length * 15
+                                                                            rei2 = rei2 + st1.Length
                                                                         Else
 
-                                                                            If ax161.Length < ax162.Length Then
+                                                                            If st1.Length < st2.Length Then
 
-                                                                                ax8 = (ax162.Length - ax161.Length) * 7
-                                                                                ax10 = xx + ax1 + 5
-                                                                                ax11 = 0
-                                                                                ax12 = 0
-                                                                                ax13 = 0
-                                                                                ax15 = 0
-                                                                                ax141 = 0
-                                                                                For i115 = 0 To ax161.Length - 1
+                                                                                o = (st2.Length - st1.Length) * 7
+                                                                                m = xx + xpl + 5
+                                                                                f = 0
+                                                                                i = 0
+                                                                                k = 0
+                                                                                n = 0
+                                                                                j = 0
+                                                                                For ic = 0 To st1.Length - 1
 
-                                                                                    If ax161.Substring(i115, 1) = "√" Then
+                                                                                    If st1.Substring(ic, 1) = "√" Then
 
 
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, ax10, yy - 12)
-                                                                                        ax12 = ax10 + 15 + 5
-                                                                                        ax10 = ax10 + 15 + 2
-                                                                                        ax11 = 6
-                                                                                        ax15 = 2
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                                                                                        i = m + 15 + 5
+                                                                                        m = m + 15 + 2
+                                                                                        f = 6
+                                                                                        n = 2
                                                                                     Else
-                                                                                        If ax161.Substring(i115, 1) = "Æ" Then
-                                                                                            g3.DrawString("+", fnt, Brushes.Black, ax10 + ax8, yy - 14)
-                                                                                            g3.DrawString("-", fnt, Brushes.Black, ax10 + ax8, yy - 4)
-                                                                                            ax10 = ax10 + 14
+                                                                                        If st1.Substring(ic, 1) = "Æ" Then
+                                                                                            g3.DrawString("+", fnt, Brushes.Black, m + o, yy - 14)
+                                                                                            g3.DrawString("-", fnt, Brushes.Black, m + o, yy - 4)
+                                                                                            m = m + 14
                                                                                         Else
 
-                                                                                            If ax161.Substring(i115, 1) = "^" Then
-                                                                                                g3.DrawString("2", fntt, Brushes.Black, ax10 + ax8 + 4, yy - 12)
-                                                                                                ax10 = ax10 + 10
+                                                                                            If st1.Substring(ic, 1) = "^" Then
+                                                                                                g3.DrawString("2", fntt, Brushes.Black, m + o + 4, yy - 12)
+                                                                                                m = m + 10
                                                                                             Else
-                                                                                                If ax161.Substring(i115, 1) >= "a" And ax161.Substring(i115, 1) <= "z" Then
-                                                                                                    g3.DrawString(ax161.Substring(i115, 1), fntcc, Brushes.Black, ax10 + ax8, yy - 12 - 5 + 2)
+                                                                                                If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                                                                                                    g3.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m + o, yy - 12 - 5 + 2)
                                                                                                 Else
-                                                                                                    g3.DrawString(ax161.Substring(i115, 1), fnt, Brushes.Black, ax10 + ax8, yy - 12)
+                                                                                                    g3.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m + o, yy - 12)
                                                                                                 End If
-                                                                                                ax10 = ax10 + 14
+                                                                                                m = m + 14
                                                                                             End If
                                                                                         End If
                                                                                     End If
-                                                                                    If ax11 = 6 Then
-                                                                                        If ax161.Substring(i115, 1) = "+" Or ax161.Substring(i115, 1) = "-" Then
+                                                                                    If f = 6 Then
+                                                                                        If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
 
-                                                                                            ax141 = ax10 + 5 - 14
+                                                                                            j = m + 5 - 14
                                                                                         End If
                                                                                     End If
                                                                                 Next
-                                                                                For i4 = 0 To ax162.Length - 1
-                                                                                    If ax162.Substring(i4, 1) >= "a" And ax162.Substring(i4, 1) <= "z" Then
-                                                                                        g3.DrawString(ax162.Substring(i4, 1), fntcc, Brushes.Black, xx + ax1 + 5 + 15 * i4, 23 + yy - 12 - 5 + 2)
+                                                                                For ic = 0 To st2.Length - 1
+                                                                                    If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                                                                                        g3.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12 - 5 + 2)
                                                                                     Else
-                                                                                        g3.DrawString(ax162.Substring(i4, 1), fnt, Brushes.Black, xx + ax1 + 5 + 15 * i4, 23 + yy - 12)
+                                                                                        g3.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12)
                                                                                     End If
 
                                                                                 Next
-                                                                                ax9 = ax162.Length * 13 + 5
-                                                                                g3.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 13, 25 + yy - 12)
-                                                                                ax1 = ax1 + ax9 + 7 + 5
-                                                                                ax2 = ax2 + ax162.Length + 1
+                                                                                l = st2.Length * 13 + 5
+                                                                                g3.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 13, 25 + yy - 12)
+                                                                                xpl = xpl + l + 7 + 5
+                                                                                rei2 = rei2 + st2.Length + 1
 
                                                                             Else
-                                                                                ax8 = (ax161.Length - ax162.Length) * 7
-                                                                                ax10 = xx + ax1 + 5
-                                                                                ax11 = 0
-                                                                                ax12 = 0
-                                                                                ax13 = 0
-                                                                                ax15 = 0
-                                                                                ax141 = 0
-                                                                                For i15 = 0 To ax161.Length - 1
-                                                                                    If ax161.Substring(i15, 1) = "√" Then
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, ax10, yy - 12)
-                                                                                        ax12 = ax10 + 15 + 5
-                                                                                        ax10 = ax10 + 15 + 2
-                                                                                        ax11 = 6
-                                                                                        ax15 = 2
+                                                                                o = (st1.Length - st2.Length) * 7
+                                                                                m = xx + xpl + 5
+                                                                                f = 0
+                                                                                i = 0
+                                                                                k = 0
+                                                                                n = 0
+                                                                                j = 0
+                                                                                For ic = 0 To st1.Length - 1
+                                                                                    If st1.Substring(ic, 1) = "√" Then
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                                                                                        i = m + 15 + 5
+                                                                                        m = m + 15 + 2
+                                                                                        f = 6
+                                                                                        n = 2
                                                                                     Else
-                                                                                        If ax161.Substring(i15, 1) = "Æ" Then
+                                                                                        If st1.Substring(ic, 1) = "Æ" Then
 
-                                                                                            g3.DrawString("+", fnt, Brushes.Black, ax10, yy - 14)
-                                                                                            g3.DrawString("-", fnt, Brushes.Black, ax10, yy - 4)
-                                                                                            ax10 = ax10 + 14
+                                                                                            g3.DrawString("+", fnt, Brushes.Black, m, yy - 14)
+                                                                                            g3.DrawString("-", fnt, Brushes.Black, m, yy - 4)
+                                                                                            m = m + 14
                                                                                         Else
-                                                                                            If ax161.Substring(i15, 1) = "^" Then
+                                                                                            If st1.Substring(ic, 1) = "^" Then
 
-                                                                                                g3.DrawString("2", fntt, Brushes.Black, ax10 + 4, yy - 12)
-                                                                                                ax10 = ax10 + 10
+                                                                                                g3.DrawString("2", fntt, Brushes.Black, m + 4, yy - 12)
+                                                                                                m = m + 10
 
                                                                                             Else
-                                                                                                If ax161.Substring(i15, 1) >= "a" And ax161.Substring(i15, 1) <= "z" Then
-                                                                                                    g3.DrawString(ax161.Substring(i15, 1), fntcc, Brushes.Black, ax10, yy - 12 - 5 + 2)
+                                                                                                If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                                                                                                    g3.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m, yy - 12 - 5 + 2)
                                                                                                 Else
-                                                                                                    g3.DrawString(ax161.Substring(i15, 1), fnt, Brushes.Black, ax10, yy - 12)
+                                                                                                    g3.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m, yy - 12)
 
                                                                                                 End If
-                                                                                                ax10 = ax10 + 14
+                                                                                                m = m + 14
                                                                                             End If
                                                                                         End If
                                                                                     End If
-                                                                                    If ax11 = 6 Then
-                                                                                        If ax161.Substring(i15, 1) = "+" Or ax161.Substring(i15, 1) = "-" Then
+                                                                                    If f = 6 Then
+                                                                                        If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
 
-                                                                                            ax141 = ax10 + 5 - 14
+                                                                                            j = m + 5 - 14
                                                                                         End If
                                                                                     End If
                                                                                 Next
-                                                                                If ax11 = 6 Then
-                                                                                    ax13 = ax10 + 5
-                                                                                    If ax13 > ax141 And ax141 > 0 Then
-                                                                                        g3.DrawLine(pen1b, ax12, yy - 11, ax141, yy - 11)
+                                                                                If f = 6 Then
+                                                                                    k = m + 5
+                                                                                    If k > j And j > 0 Then
+                                                                                        g3.DrawLine(pen1b, i, yy - 11, j, yy - 11)
                                                                                     Else
-                                                                                        g3.DrawLine(pen1b, ax12, yy - 11, ax13, yy - 11)
+                                                                                        g3.DrawLine(pen1b, i, yy - 11, k, yy - 11)
                                                                                     End If
                                                                                 End If
-                                                                                For i4 = 0 To ax162.Length - 1
-                                                                                    If ax162.Substring(i4, 1) >= "a" And ax162.Substring(i4, 1) <= "z" Then
-                                                                                        g3.DrawString(ax162.Substring(i4, 1), fntcc, Brushes.Black, xx + ax1 + 5 + ax8 + ax15 + 15 * i4, 23 + yy - 12 - 5 + 2)
+                                                                                For ic = 0 To st2.Length - 1
+                                                                                    If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                                                                                        g3.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12 - 5 + 2)
                                                                                     Else
-                                                                                        g3.DrawString(ax162.Substring(i4, 1), fnt, Brushes.Black, xx + ax1 + 5 + ax8 + ax15 + 15 * i4, 23 + yy - 12)
+                                                                                        g3.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12)
                                                                                     End If
                                                                                 Next
-                                                                                ax9 = ax161.Length * 14 + 5
-                                                                                g3.DrawLine(pen1b, xx + ax1 + 5, 25 + yy - 12, xx + ax1 + ax9 + 7 + ax11, 25 + yy - 12)
-                                                                                ax1 = ax1 + ax9 + 7 + 5 + ax11 - 5
-                                                                                ax2 = ax2 + ax161.Length + 1
+                                                                                l = st1.Length * 14 + 5
+                                                                                g3.DrawLine(pen1b, xx + xpl + 5, 25 + yy - 12, xx + xpl + l + 7 + f, 25 + yy - 12)
+                                                                                xpl = xpl + l + 7 + 5 + f - 5
+                                                                                rei2 = rei2 + st1.Length + 1
                                                                             End If
 
                                                                         End If
 
                                                                     End If
                                                                 Else
-                                                                    g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + ax1, yy)
+                                                                    g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + xpl, yy)
                                                                     If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
-                                                                        ax1 = ax1 + 14
-                                                                        ax2 = ax2 + 1
+                                                                        xpl = xpl + 14
+                                                                        rei2 = rei2 + 1
                                                                     Else
                                                                         If Strings.Left(st, 1) = "°" Then
-                                                                            ax1 = ax1 + 12
+                                                                            xpl = xpl + 12
                                                                         Else
 
-                                                                            ax1 = ax1 + 28
+                                                                            xpl = xpl + 28
                                                                         End If
-                                                                        ax2 = ax2 + 2
+                                                                        rei2 = rei2 + 2
                                                                     End If
 
                                                                 End If
@@ -871,22 +871,22 @@ Public Class Form65
 
             End If
             ' su = 20 wraps after 40 half-width units or once past 540 px, as in gyou2.
-            If ax2 >= (su * 2) Or ax1 > (27 * su) Then
+            If rei2 >= (su * 2) Or xpl > (27 * su) Then
 
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
-                    g3.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + ax1, yy)
+                    g3.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + xpl, yy)
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
-                ax5 = ax1
-                ax2 = 0
-                yy = yy + ax7
-                ax1 = 0
+                rei3 = xpl
+                rei2 = 0
+                yy = yy + rei
+                xpl = 0
             End If
             st = st.Remove(0, 1)
         Next
-        igib.Dispose()
-        ibib.Dispose()
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Fills the 20 problem slots from ComboBox1 to ComboBox20. For slot n it stores the four
