@@ -98,60 +98,62 @@ Public Class Form45
     ''' and fractions. Any other character is drawn in the regular font.
     ''' </summary>
     Sub gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
-        Dim ku As Integer
-        Dim ii As Integer
-        Dim ij As Integer
-        Dim i5 As Integer
-        Dim i1 As Integer
-        Dim i3 As Integer
-        Dim ss3 As Integer
-        Dim ss1 As String
-        Dim ss2 As String
-        Dim shobi As Integer
-        Dim boshi As Integer
-        Dim ss As Integer
+        Dim xpl As Integer
+        Dim rei As Integer
+        Dim ic As Integer
+        Dim h As Integer
+        Dim rei2 As Integer
+        Dim o As Integer
+        Dim ia As Integer
+        Dim st1 As String
+        Dim st2 As String
+        Dim bu1 As String
+        Dim bu2 As String
+        Dim rei3 As Integer
+        Dim l As Integer
+        Dim ib As Integer
+        Dim kaisu As Integer
         Dim i As Integer
-        Dim ss4 As Integer
-        Dim ss5 As Integer
-        Dim ss6 As Integer
-        Dim ss7 As Integer
-        Dim ss8 As Integer
-        Dim nextxx As Integer
-        Dim imgg As Bitmap = New Bitmap(50, 100)
-        Dim g6 As Graphics
-        g6 = Graphics.FromImage(imgg)
-        ii = 40 ' 行間隔
+        Dim k As Integer
+        Dim n As Integer
+        Dim m As Integer
+        Dim f As Integer
+        Dim j As Integer
+        Dim canv As Bitmap = New Bitmap(50, 100)
+        Dim cg As Graphics
+        cg = Graphics.FromImage(canv)
+        rei = 40 ' 行間隔
         ' Text starts 12 px below the given yy. yy is ByVal, so moving it down for each line
         ' leaves the caller's value unchanged.
         yy = 12 + yy
-        ku = 0
-        i1 = 0
-        ' ku is the pen offset in pixels from xx, and i1 is the line length in half-width units. A
-        ' line wraps once i1 reaches su*2 or ku passes 27*su. With su = 20 that is 40 units or
+        xpl = 0
+        rei2 = 0
+        ' xpl is the pen offset in px from xx, and rei2 the line length in half-width units. A
+        ' line wraps once rei2 reaches su*2 or xpl passes 27*su. With su = 20 that is 40 units or
         ' more than 540 px. The wrap test runs only after a whole character or group is drawn, so
         ' a long group can pass the limit.
-        i = st.Length
+        kaisu = st.Length
         '行配置ｙ開始
-        For ss = 1 To i
+        For ib = 1 To kaisu
             ' Letters a to z are drawn in italic Times New Roman. m and w advance 22 px and the
             ' rest 15 px.
             If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
-                g.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + ku, yy - 6 + 2)
+                g.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + xpl, yy - 6 + 2)
 
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
-                    ku = ku + 22
+                    xpl = xpl + 22
                 Else
-                    ku = ku + 15
+                    xpl = xpl + 15
                 End If
-                i1 = i1 + 1
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             ' "~" and "^" draw a small 3 or 2 at the top of the line as an exponent. "Ò" and "Ó"
             ' draw a 2 or 3 a further 12 px up.
             If Microsoft.VisualBasic.Left(st, 1) = "~" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + ku + 3, yy)
-                ku = ku + 12
-                i1 = i1 + 1
+                g.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             ' The bracket marks render "(", ")", "{" or "}" into the 50x100 scratch bitmap and
@@ -159,42 +161,42 @@ Public Class Form45
             ' The scratch image keeps its white fill, so the whole 50x200 target area is painted
             ' white.
             If Microsoft.VisualBasic.Left(st, 1) = "Í" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString("(", fnt, Brushes.Black, -7, 0)
-                g.DrawImage(imgg, xx + ku + 5, yy - 12, 50, 200)
-                ku = ku + 11
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("(", fnt, Brushes.Black, -7, 0)
+                g.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
+                xpl = xpl + 11
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ì" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString(")", fnt, Brushes.Black, -4, 0)
-                g.DrawImage(imgg, xx + ku + 3, yy - 12, 50, 200)
-                ku = ku + 14 - 5 + 3
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString(")", fnt, Brushes.Black, -4, 0)
+                g.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                xpl = xpl + 14 - 5 + 3
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ú" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString("{", fnt, Brushes.Black, -7, 0)
-                g.DrawImage(imgg, xx + ku + 5, yy - 12, 50, 200)
-                ku = ku + 11
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("{", fnt, Brushes.Black, -7, 0)
+                g.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
+                xpl = xpl + 11
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ù" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString("}", fnt, Brushes.Black, -4, 0)
-                g.DrawImage(imgg, xx + ku + 3, yy - 12, 50, 200)
-                ku = ku + 14 - 5 + 3
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("}", fnt, Brushes.Black, -4, 0)
+                g.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                xpl = xpl + 14 - 5 + 3
+                rei2 = rei2 + 1
                 GoTo 2
             End If
 
             ' "&text&" draws the text under a radical: a √ sign, the text 19 px to its right, and
-            ' a 1 px overline. For "&3&", ku grows by 1*16+24 = 40 and i1 by 2.
+            ' a 1 px overline. For "&3&", xpl grows by 1*16+24 = 40 and rei2 by 2.
             If Microsoft.VisualBasic.Left(st, 1) = "&" Then
-                ' The loop count i was fixed from the original length, but this token consumes its
+                ' The loop count kaisu is the original length, but this token consumes its
                 ' whole group in one pass. The spaces appended here and below keep st long enough
                 ' that Left and Remove(0, 1) still have a character on every remaining pass,
                 ' because Remove(0, 1) on an empty string throws. The extra blanks are drawn at
@@ -202,83 +204,83 @@ Public Class Form45
                 st = st.Remove(0, 1) + "   "
                 ' The closing mark must be present. Without it IndexOf returns -1 and Left throws
                 ' for the negative length.
-                i5 = st.IndexOf("&")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                ss2 = ""
-                For ss3 = 1 To ss1.Length + 2
-                    ss2 += " "
+                h = st.IndexOf("&")
+                bu2 = Microsoft.VisualBasic.Left(st, h)
+                bu1 = ""
+                For ia = 1 To bu2.Length + 2
+                    bu1 += " "
                 Next
                 ' After this st starts with the closing mark, and the Remove(0, 1) at the end of
                 ' the pass drops it.
-                st = st.Remove(0, i5) + ss2
-                g.DrawString("√", fnt, Brushes.Black, xx + ku + 3, yy)
-                g.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3 + 19, yy)
+                st = st.Remove(0, h) + bu1
+                g.DrawString("√", fnt, Brushes.Black, xx + xpl + 3, yy)
+                g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3 + 19, yy)
 
-                ku = ku + ss1.Length * 16 + 24
-                i1 = i1 + ss1.Length + 1
-                g.DrawLine(pen1b, xx + ku - ss1.Length * 16, yy + 1, xx + ku, yy + 1)
+                xpl = xpl + bu2.Length * 16 + 24
+                rei2 = rei2 + bu2.Length + 1
+                g.DrawLine(pen1b, xx + xpl - bu2.Length * 16, yy + 1, xx + xpl, yy + 1)
                 GoTo 2
             End If
             ' "@text@" draws the group as one string at 16 px per character, with no wrap inside
             ' it.
             If Microsoft.VisualBasic.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
-                i5 = st.IndexOf("@")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                ss2 = ""
-                For ss3 = 1 To ss1.Length + 2
-                    ss2 += " "
+                h = st.IndexOf("@")
+                bu2 = Microsoft.VisualBasic.Left(st, h)
+                bu1 = ""
+                For ia = 1 To bu2.Length + 2
+                    bu1 += " "
                 Next
-                st = st.Remove(0, i5) + ss2
-                g.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3, yy)
+                st = st.Remove(0, h) + bu1
+                g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
 
-                ku = ku + ss1.Length * 16
+                xpl = xpl + bu2.Length * 16
 
-                i1 = i1 + ss1.Length
+                rei2 = rei2 + bu2.Length
                 GoTo 2
             End If
             ' "¢text¢" draws the group with a shallow arc over it: the upper half of a 24 by 10
             ' ellipse, starting at 185° and sweeping 170°.
             If Microsoft.VisualBasic.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
-                i5 = st.IndexOf("¢")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                ss2 = ""
-                For ss3 = 1 To ss1.Length + 2
-                    ss2 += " "
+                h = st.IndexOf("¢")
+                bu2 = Microsoft.VisualBasic.Left(st, h)
+                bu1 = ""
+                For ia = 1 To bu2.Length + 2
+                    bu1 += " "
                 Next
-                st = st.Remove(0, i5) + ss2
-                g.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3, yy)
-                ku = ku + ss1.Length * 16
-                i1 = i1 + ss1.Length
-                g.DrawArc(pen1b, xx + ku - ss1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                st = st.Remove(0, h) + bu1
+                g.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
+                xpl = xpl + bu2.Length * 16
+                rei2 = rei2 + bu2.Length
+                g.DrawArc(pen1b, xx + xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                 GoTo 2
             End If
             ' "Æ" draws ± as a "+" with a "-" 10 px below it.
             If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
-                g.DrawString("+", fnt, Brushes.Black, xx + ku + 3, yy - 2)
-                g.DrawString("-", fnt, Brushes.Black, xx + ku + 3, yy + 8)
-                ku = ku + 17
-                i1 = i1 + 1
+                g.DrawString("+", fnt, Brushes.Black, xx + xpl + 3, yy - 2)
+                g.DrawString("-", fnt, Brushes.Black, xx + xpl + 3, yy + 8)
+                xpl = xpl + 17
+                rei2 = rei2 + 1
                 GoTo 2
             End If
 
             If Microsoft.VisualBasic.Left(st, 1) = "^" Then
-                g.DrawString("2", fntt, Brushes.Black, xx + ku + 3, yy)
-                ku = ku + 12
-                i1 = i1 + 1
+                g.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fntt, Brushes.Black, xx + ku + 3, yy - 12)
-                ku = ku + 12
-                i1 = i1 + 1
+                g.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + ku + 3, yy - 12)
-                ku = ku + 12
-                i1 = i1 + 1
+                g.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             ' "#num/den#" draws a fraction. The numerator runs up to the first "/" and the
@@ -286,538 +288,540 @@ Public Class Form45
             ' "&".
             If Microsoft.VisualBasic.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
-                i5 = st.IndexOf("/")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                st = st.Remove(0, i5 + 1) + "                   　  "
-                i5 = st.IndexOf("#")
-                ss2 = Microsoft.VisualBasic.Left(st, i5)
-                st = st.Remove(0, i5) + "                    　 "
-                ku = ku + 2
+                h = st.IndexOf("/")
+                st1 = Microsoft.VisualBasic.Left(st, h)
+                st = st.Remove(0, h + 1) + "                   　  "
+                h = st.IndexOf("#")
+                st2 = Microsoft.VisualBasic.Left(st, h)
+                st = st.Remove(0, h) + "                    　 "
+                xpl = xpl + 2
                 ' A zero numerator prints just "0". A denominator of "1" prints the numerator
                 ' inline. So "#0/5#" and "#7/1#" come out as plain numbers.
-                If ss1 = "0" Then
-                    g.DrawString("0", fnt, Brushes.Black, xx + ku, yy)
-                    ku = ku + 15
-                    i1 = i1 + 1
+                If st1 = "0" Then
+                    g.DrawString("0", fnt, Brushes.Black, xx + xpl, yy)
+                    xpl = xpl + 15
+                    rei2 = rei2 + 1
                     GoTo 2
                 End If
-                If ss2 = "1" Then
-                    g.DrawString(ss1, fnt, Brushes.Black, xx + ku, yy)
-                    ku = ku + ss1.Length * 15
-                    i1 = i1 + ss1.Length
+                If st2 = "1" Then
+                    g.DrawString(st1, fnt, Brushes.Black, xx + xpl, yy)
+                    xpl = xpl + st1.Length * 15
+                    rei2 = rei2 + st1.Length
                     GoTo 2
                 End If
                 ' Otherwise the shorter part is centred by 7 px per character of difference, which
-                ' is half the 14 px advance. For "#1/12#", i3 = (2-1)*7 = 7, so the 1 sits over
+                ' is half the 14 px advance. For "#1/12#", o = (2-1)*7 = 7, so the 1 sits over
                 ' the middle of the 12.
-                If ss1.Length < ss2.Length Then
-                    i3 = (ss2.Length - ss1.Length) * 7
-                    ss7 = xx + ku + 5
-                    ss8 = 0
-                    ss4 = 0
-                    ss5 = 0
-                    ss6 = 0
-                    nextxx = 0
+                If st1.Length < st2.Length Then
+                    o = (st2.Length - st1.Length) * 7
+                    m = xx + xpl + 5
+                    f = 0
+                    i = 0
+                    k = 0
+                    n = 0
+                    j = 0
 
-                    For ij = 0 To ss1.Length - 1
-                        ' A "√" in the numerator starts a radical. ss4 remembers where its
-                        ' overline begins, and ss8 = 6 widens the bar and the advance by 6 px.
-                        If ss1.Substring(ij, 1) = "√" Then
-                            g.DrawString("√", fnt, Brushes.Black, ss7, yy - 12)
-                            ss4 = ss7 + 15 + 5
-                            ss7 = ss7 + 15 + 2
-                            ss8 = 6
-                            ss6 = 2
+                    For ic = 0 To st1.Length - 1
+                        ' A "√" in the numerator starts a radical. i remembers where its
+                        ' overline begins, and f = 6 widens the bar and the advance by 6 px.
+                        If st1.Substring(ic, 1) = "√" Then
+                            g.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                            i = m + 15 + 5
+                            m = m + 15 + 2
+                            f = 6
+                            n = 2
                             GoTo 1
                         End If
-                        If ss1.Substring(ij, 1) = "Æ" Then
-                            g.DrawString("+", fnt, Brushes.Black, ss7 + i3, yy - 14)
-                            g.DrawString("-", fnt, Brushes.Black, ss7 + i3, yy - 4)
-                            ss7 = ss7 + 14
+                        If st1.Substring(ic, 1) = "Æ" Then
+                            g.DrawString("+", fnt, Brushes.Black, m + o, yy - 14)
+                            g.DrawString("-", fnt, Brushes.Black, m + o, yy - 4)
+                            m = m + 14
 
                             GoTo 1
                         End If
-                        If ss1.Substring(ij, 1) = "^" Then
-                            g.DrawString("2", fntt, Brushes.Black, ss7 + i3 + 4, yy - 12)
-                            ss7 = ss7 + 10
+                        If st1.Substring(ic, 1) = "^" Then
+                            g.DrawString("2", fntt, Brushes.Black, m + o + 4, yy - 12)
+                            m = m + 10
                             GoTo 1
                         End If
-                        If ss1.Substring(ij, 1) >= "a" And ss1.Substring(ij, 1) <= "z" Then
-                            g.DrawString(ss1.Substring(ij, 1), fntcc, Brushes.Black, ss7 + i3, yy - 12 - 5 + 2)
+                        If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                            g.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m + o, yy - 12 - 5 + 2)
                         Else
-                            g.DrawString(ss1.Substring(ij, 1), fnt, Brushes.Black, ss7 + i3, yy - 12)
+                            g.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m + o, yy - 12)
                         End If
-                        ss7 = ss7 + 14
+                        m = m + 14
 
-1:                      If ss8 = 6 Then
-                            If ss1.Substring(ij, 1) = "+" Or ss1.Substring(ij, 1) = "-" Then
-                                nextxx = ss7 + 5 - 14
+1:                      If f = 6 Then
+                            If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
+                                j = m + 5 - 14
                             End If
                         End If
                     Next
-                    For ij = 0 To ss2.Length - 1
-                        If ss2.Substring(ij, 1) >= "a" And ss2.Substring(ij, 1) <= "z" Then
+                    For ic = 0 To st2.Length - 1
+                        If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
                             ' Denominator glyphs sit 23 px below the numerator and 15 px apart.
                             ' Letters again use the italic font with their own small lift.
-                            g.DrawString(ss2.Substring(ij, 1), fntcc, Brushes.Black, xx + ku + 5 + 15 * ij, 23 + yy - 12 - 5 + 2)
+                            g.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12 - 5 + 2)
                         Else
-                            g.DrawString(ss2.Substring(ij, 1), fnt, Brushes.Black, xx + ku + 5 + 15 * ij, 23 + yy - 12)
+                            g.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12)
                         End If
                     Next
-                    ' A two-character denominator gives boshi = 2*13+5 = 31, a bar from ku+5 to
-                    ' ku+44, and ku growing by 31+12 = 43.
-                    boshi = ss2.Length * 13 + 5
-                    g.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 13, 23 + 2 + yy - 12)
-                    ku = ku + boshi + 7 + 5
-                    i1 = i1 + ss2.Length + 1
+                    ' A two-character denominator gives l = 2*13+5 = 31, a bar from xpl+5 to
+                    ' xpl+44, and xpl growing by 31+12 = 43.
+                    l = st2.Length * 13 + 5
+                    g.DrawLine(pen1b, xx + xpl + 5, 23 + 2 + yy - 12, xx + xpl + l + 13, 23 + 2 + yy - 12)
+                    xpl = xpl + l + 7 + 5
+                    rei2 = rei2 + st2.Length + 1
                 Else
-                    i3 = (ss1.Length - ss2.Length) * 7
-                    ss7 = xx + ku + 5
-                    ss8 = 0
-                    ss4 = 0
-                    ss5 = 0
-                    ss6 = 0
-                    nextxx = 0
+                    o = (st1.Length - st2.Length) * 7
+                    m = xx + xpl + 5
+                    f = 0
+                    i = 0
+                    k = 0
+                    n = 0
+                    j = 0
 
-                    For ij = 0 To ss1.Length - 1
+                    For ic = 0 To st1.Length - 1
 
-                        If ss1.Substring(ij, 1) = "√" Then
-                            g.DrawString("√", fnt, Brushes.Black, ss7, yy - 12)
-                            ss4 = ss7 + 15 + 5
-                            ss7 = ss7 + 15 + 2
-                            ss8 = 6
-                            ss6 = 2
+                        If st1.Substring(ic, 1) = "√" Then
+                            g.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                            i = m + 15 + 5
+                            m = m + 15 + 2
+                            f = 6
+                            n = 2
                             GoTo 3
                         End If
-                        If ss1.Substring(ij, 1) = "Æ" Then
-                            g.DrawString("+", fnt, Brushes.Black, ss7, yy - 14)
-                            g.DrawString("-", fnt, Brushes.Black, ss7, yy - 4)
-                            ss7 = ss7 + 14
+                        If st1.Substring(ic, 1) = "Æ" Then
+                            g.DrawString("+", fnt, Brushes.Black, m, yy - 14)
+                            g.DrawString("-", fnt, Brushes.Black, m, yy - 4)
+                            m = m + 14
 
                             GoTo 3
                         End If
-                        If ss1.Substring(ij, 1) = "^" Then
-                            g.DrawString("2", fntt, Brushes.Black, ss7 + 4, yy - 12)
-                            ss7 = ss7 + 10
+                        If st1.Substring(ic, 1) = "^" Then
+                            g.DrawString("2", fntt, Brushes.Black, m + 4, yy - 12)
+                            m = m + 10
                             GoTo 3
                         End If
-                        If ss1.Substring(ij, 1) >= "a" And ss1.Substring(ij, 1) <= "z" Then
-                            g.DrawString(ss1.Substring(ij, 1), fntcc, Brushes.Black, ss7, yy - 12 - 5 + 2)
+                        If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                            g.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m, yy - 12 - 5 + 2)
                         Else
-                            g.DrawString(ss1.Substring(ij, 1), fnt, Brushes.Black, ss7, yy - 12)
+                            g.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m, yy - 12)
                         End If
-                        ss7 = ss7 + 14
+                        m = m + 14
 
-3:                      If ss8 = 6 Then
-                            ' Each "+" or "-" after the √ moves nextxx, so the overline stops at
+3:                      If f = 6 Then
+                            ' Each "+" or "-" after the √ moves j, so the overline stops at
                             ' the last such sign. In "√3+1" it covers only the 3.
-                            If ss1.Substring(ij, 1) = "+" Or ss1.Substring(ij, 1) = "-" Then
-                                nextxx = ss7 + 5 - 14
+                            If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
+                                j = m + 5 - 14
                             End If
                         End If
                     Next
-                    ' The overline runs to nextxx when a sign followed the √. Otherwise it runs to
+                    ' The overline runs to j when a sign followed the √. Otherwise it runs to
                     ' just past the last numerator glyph.
-                    If ss8 = 6 Then
-                        ss5 = ss7 + 5
-                        If ss5 > nextxx And nextxx > 0 Then
-                            g.DrawLine(pen1b, ss4, yy - 11, nextxx, yy - 11)
+                    If f = 6 Then
+                        k = m + 5
+                        If k > j And j > 0 Then
+                            g.DrawLine(pen1b, i, yy - 11, j, yy - 11)
                         Else
-                            g.DrawLine(pen1b, ss4, yy - 11, ss5, yy - 11)
+                            g.DrawLine(pen1b, i, yy - 11, k, yy - 11)
                         End If
 
                     End If
-                    For ij = 0 To ss2.Length - 1
-                        If ss2.Substring(ij, 1) >= "a" And ss2.Substring(ij, 1) <= "z" Then
-                            g.DrawString(ss2.Substring(ij, 1), fntcc, Brushes.Black, xx + ku + 5 + i3 + ss6 + 15 * ij, 23 + yy - 12 - 5 + 2)
+                    For ic = 0 To st2.Length - 1
+                        If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                            g.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12 - 5 + 2)
                         Else
-                            g.DrawString(ss2.Substring(ij, 1), fnt, Brushes.Black, xx + ku + 5 + i3 + ss6 + 15 * ij, 23 + yy - 12)
+                            g.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12)
                         End If
                     Next
-                    ' With a numerator at least as long as the denominator, e.g. "#3/4#", boshi =
-                    ' 1*14+5 = 19. ku then grows by 2+19+7 = 28 in total, plus ss8 when there is a
+                    ' With a numerator at least as long as the denominator, e.g. "#3/4#", l =
+                    ' 1*14+5 = 19. xpl then grows by 2+19+7 = 28 in total, plus f when there is a
                     ' radical.
-                    boshi = ss1.Length * 14 + 5
-                    g.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 7 + ss8, 23 + 2 + yy - 12)
-                    ku = ku + boshi + 7 + 5 + ss8 - 5
-                    i1 = i1 + ss1.Length + 1
+                    l = st1.Length * 14 + 5
+                    g.DrawLine(pen1b, xx + xpl + 5, 23 + 2 + yy - 12, xx + xpl + l + 7 + f, 23 + 2 + yy - 12)
+                    xpl = xpl + l + 7 + 5 + f - 5
+                    rei2 = rei2 + st1.Length + 1
                 End If
 
 
             Else
-                g.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + ku, yy)
+                g.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + xpl, yy)
 
                 ' The Shift_JIS byte count tells half-width from full-width. One byte advances 14
                 ' px and counts one unit; two bytes advance 28 px and count two.
                 If Microsoft.VisualBasic.Left(st, 1).Length = LenB(Microsoft.VisualBasic.Left(st, 1)) Then
-                    ku = ku + 14
-                    i1 = i1 + 1
+                    xpl = xpl + 14
+                    rei2 = rei2 + 1
                 Else
                     ' "°" is two bytes in Shift_JIS but is drawn narrow, so it advances only 12 px
                     ' while still counting two units.
                     If Microsoft.VisualBasic.Left(st, 1) = "°" Then
-                        ku = ku + 12
+                        xpl = xpl + 12
 
                     Else
-                        ku = ku + 28
+                        xpl = xpl + 28
 
                     End If
-                    i1 = i1 + 2
+                    rei2 = rei2 + 2
                 End If
             End If
-2:          If i1 >= su * 2 Or ku > 27 * su Then
+2:          If rei2 >= su * 2 Or xpl > 27 * su Then
                 ' When the character after the wrap point is a Japanese or ASCII full stop or
                 ' comma, it is drawn at the end of this line rather than starting the next one.
                 ' Here one space is appended and the current character removed, and the
                 ' punctuation is removed at the end of the pass. This keeps st long enough for the
                 ' remaining passes.
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
-                    g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + ku, yy)
+                    g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + xpl, yy)
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
-                shobi = ku
-                i1 = 0
-                yy = yy + ii
-                ku = 0
+                rei3 = xpl
+                rei2 = 0
+                yy = yy + rei
+                xpl = 0
             End If
             st = st.Remove(0, 1)
         Next
-        g6.Dispose()
-        imgg.Dispose()
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' This uses the same layout rules and marks as gyou2 but draws onto g3, the 230x600 img3. A
     ''' change to one should be made in both.
     ''' </summary>
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
-        Dim ku As Integer
-        Dim ii As Integer
-        Dim ij As Integer
-        Dim i5 As Integer
-        Dim i1 As Integer
-        Dim i3 As Integer
-        Dim ss3 As Integer
-        Dim ss1 As String
-        Dim ss2 As String
-        Dim shobi As Integer
-        Dim boshi As Integer
-        Dim ss As Integer
+        Dim xpl As Integer
+        Dim rei As Integer
+        Dim ic As Integer
+        Dim h As Integer
+        Dim rei2 As Integer
+        Dim o As Integer
+        Dim ia As Integer
+        Dim st1 As String
+        Dim st2 As String
+        Dim bu1 As String
+        Dim bu2 As String
+        Dim rei3 As Integer
+        Dim l As Integer
+        Dim ib As Integer
+        Dim kaisu As Integer
         Dim i As Integer
-        Dim ss4 As Integer
-        Dim ss5 As Integer
-        Dim ss6 As Integer
-        Dim ss7 As Integer
-        Dim ss8 As Integer
-        Dim nextxx As Integer
-        Dim imgg As Bitmap = New Bitmap(50, 100)
-        Dim g6 As Graphics
-        g6 = Graphics.FromImage(imgg)
-        ii = 40 ' 行間隔
+        Dim k As Integer
+        Dim n As Integer
+        Dim m As Integer
+        Dim f As Integer
+        Dim j As Integer
+        Dim canv As Bitmap = New Bitmap(50, 100)
+        Dim cg As Graphics
+        cg = Graphics.FromImage(canv)
+        rei = 40 ' 行間隔
         yy = 12 + yy
-        ku = 0
-        i1 = 0
-        i = st.Length
+        xpl = 0
+        rei2 = 0
+        kaisu = st.Length
         '行配置ｙ開始
-        For ss = 1 To i
+        For ib = 1 To kaisu
             If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
-                g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + ku, yy - 6 + 2)
+                g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fntcc, Brushes.Black, xx + xpl, yy - 6 + 2)
 
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
-                    ku = ku + 22
+                    xpl = xpl + 22
                 Else
-                    ku = ku + 15
+                    xpl = xpl + 15
                 End If
-                i1 = i1 + 1
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "~" Then
-                g3.DrawString("3", fntt, Brushes.Black, xx + ku + 3, yy)
-                ku = ku + 12
-                i1 = i1 + 1
+                g3.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Í" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString("(", fnt, Brushes.Black, -7, 0)
-                g3.DrawImage(imgg, xx + ku + 5, yy - 12, 50, 200)
-                ku = ku + 11
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("(", fnt, Brushes.Black, -7, 0)
+                g3.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
+                xpl = xpl + 11
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ì" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString(")", fnt, Brushes.Black, -4, 0)
-                g3.DrawImage(imgg, xx + ku + 3, yy - 12, 50, 200)
-                ku = ku + 14 - 5 + 3
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString(")", fnt, Brushes.Black, -4, 0)
+                g3.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                xpl = xpl + 14 - 5 + 3
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ú" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString("{", fnt, Brushes.Black, -7, 0)
-                g3.DrawImage(imgg, xx + ku + 5, yy - 12, 50, 200)
-                ku = ku + 11
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("{", fnt, Brushes.Black, -7, 0)
+                g3.DrawImage(canv, xx + xpl + 5, yy - 12, 50, 200)
+                xpl = xpl + 11
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ù" Then
-                g6.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g6.DrawString("}", fnt, Brushes.Black, -4, 0)
-                g3.DrawImage(imgg, xx + ku + 3, yy - 12, 50, 200)
-                ku = ku + 14 - 5 + 3
-                i1 = i1 + 1
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("}", fnt, Brushes.Black, -4, 0)
+                g3.DrawImage(canv, xx + xpl + 3, yy - 12, 50, 200)
+                xpl = xpl + 14 - 5 + 3
+                rei2 = rei2 + 1
                 GoTo 2
             End If
 
             If Microsoft.VisualBasic.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
-                i5 = st.IndexOf("&")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                ss2 = ""
-                For ss3 = 1 To ss1.Length + 2
-                    ss2 += " "
+                h = st.IndexOf("&")
+                bu2 = Microsoft.VisualBasic.Left(st, h)
+                bu1 = ""
+                For ia = 1 To bu2.Length + 2
+                    bu1 += " "
                 Next
-                st = st.Remove(0, i5) + ss2
-                g3.DrawString("√", fnt, Brushes.Black, xx + ku + 3, yy)
-                g3.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3 + 19, yy)
+                st = st.Remove(0, h) + bu1
+                g3.DrawString("√", fnt, Brushes.Black, xx + xpl + 3, yy)
+                g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3 + 19, yy)
 
-                ku = ku + ss1.Length * 16 + 24
-                i1 = i1 + ss1.Length + 1
-                g3.DrawLine(pen1b, xx + ku - ss1.Length * 16, yy + 1, xx + ku, yy + 1)
+                xpl = xpl + bu2.Length * 16 + 24
+                rei2 = rei2 + bu2.Length + 1
+                g3.DrawLine(pen1b, xx + xpl - bu2.Length * 16, yy + 1, xx + xpl, yy + 1)
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
-                i5 = st.IndexOf("@")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                ss2 = ""
-                For ss3 = 1 To ss1.Length + 2
-                    ss2 += " "
+                h = st.IndexOf("@")
+                bu2 = Microsoft.VisualBasic.Left(st, h)
+                bu1 = ""
+                For ia = 1 To bu2.Length + 2
+                    bu1 += " "
                 Next
-                st = st.Remove(0, i5) + ss2
-                g3.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3, yy)
+                st = st.Remove(0, h) + bu1
+                g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
 
-                ku = ku + ss1.Length * 16
+                xpl = xpl + bu2.Length * 16
 
-                i1 = i1 + ss1.Length
+                rei2 = rei2 + bu2.Length
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
-                i5 = st.IndexOf("¢")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                ss2 = ""
-                For ss3 = 1 To ss1.Length + 2
-                    ss2 += " "
+                h = st.IndexOf("¢")
+                bu2 = Microsoft.VisualBasic.Left(st, h)
+                bu1 = ""
+                For ia = 1 To bu2.Length + 2
+                    bu1 += " "
                 Next
-                st = st.Remove(0, i5) + ss2
-                g3.DrawString(ss1, fnt, Brushes.Black, xx + ku + 3, yy)
-                ku = ku + ss1.Length * 16
-                i1 = i1 + ss1.Length
-                g3.DrawArc(pen1b, xx + ku - ss1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                st = st.Remove(0, h) + bu1
+                g3.DrawString(bu2, fnt, Brushes.Black, xx + xpl + 3, yy)
+                xpl = xpl + bu2.Length * 16
+                rei2 = rei2 + bu2.Length
+                g3.DrawArc(pen1b, xx + xpl - bu2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
-                g3.DrawString("+", fnt, Brushes.Black, xx + ku + 3, yy - 2)
-                g3.DrawString("-", fnt, Brushes.Black, xx + ku + 3, yy + 8)
-                ku = ku + 17
-                i1 = i1 + 1
+                g3.DrawString("+", fnt, Brushes.Black, xx + xpl + 3, yy - 2)
+                g3.DrawString("-", fnt, Brushes.Black, xx + xpl + 3, yy + 8)
+                xpl = xpl + 17
+                rei2 = rei2 + 1
                 GoTo 2
             End If
 
             If Microsoft.VisualBasic.Left(st, 1) = "^" Then
-                g3.DrawString("2", fntt, Brushes.Black, xx + ku + 3, yy)
-                ku = ku + 12
-                i1 = i1 + 1
+                g3.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g3.DrawString("2", fntt, Brushes.Black, xx + ku + 3, yy - 12)
-                ku = ku + 12
-                i1 = i1 + 1
+                g3.DrawString("2", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g3.DrawString("3", fntt, Brushes.Black, xx + ku + 3, yy - 12)
-                ku = ku + 12
-                i1 = i1 + 1
+                g3.DrawString("3", fntt, Brushes.Black, xx + xpl + 3, yy - 12)
+                xpl = xpl + 12
+                rei2 = rei2 + 1
                 GoTo 2
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
-                i5 = st.IndexOf("/")
-                ss1 = Microsoft.VisualBasic.Left(st, i5)
-                st = st.Remove(0, i5 + 1) + "                   　  "
-                i5 = st.IndexOf("#")
-                ss2 = Microsoft.VisualBasic.Left(st, i5)
-                st = st.Remove(0, i5) + "                    　 "
-                ku = ku + 2
-                If ss1 = "0" Then
-                    g3.DrawString("0", fnt, Brushes.Black, xx + ku, yy)
-                    ku = ku + 15
-                    i1 = i1 + 1
+                h = st.IndexOf("/")
+                st1 = Microsoft.VisualBasic.Left(st, h)
+                st = st.Remove(0, h + 1) + "                   　  "
+                h = st.IndexOf("#")
+                st2 = Microsoft.VisualBasic.Left(st, h)
+                st = st.Remove(0, h) + "                    　 "
+                xpl = xpl + 2
+                If st1 = "0" Then
+                    g3.DrawString("0", fnt, Brushes.Black, xx + xpl, yy)
+                    xpl = xpl + 15
+                    rei2 = rei2 + 1
                     GoTo 2
                 End If
-                If ss2 = "1" Then
-                    g3.DrawString(ss1, fnt, Brushes.Black, xx + ku, yy)
-                    ku = ku + ss1.Length * 15
-                    i1 = i1 + ss1.Length
+                If st2 = "1" Then
+                    g3.DrawString(st1, fnt, Brushes.Black, xx + xpl, yy)
+                    xpl = xpl + st1.Length * 15
+                    rei2 = rei2 + st1.Length
                     GoTo 2
                 End If
-                If ss1.Length < ss2.Length Then
-                    i3 = (ss2.Length - ss1.Length) * 7
-                    ss7 = xx + ku + 5
-                    ss8 = 0
-                    ss4 = 0
-                    ss5 = 0
-                    ss6 = 0
-                    nextxx = 0
+                If st1.Length < st2.Length Then
+                    o = (st2.Length - st1.Length) * 7
+                    m = xx + xpl + 5
+                    f = 0
+                    i = 0
+                    k = 0
+                    n = 0
+                    j = 0
 
-                    For ij = 0 To ss1.Length - 1
-                        If ss1.Substring(ij, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, ss7, yy - 12)
-                            ss4 = ss7 + 15 + 5
-                            ss7 = ss7 + 15 + 2
-                            ss8 = 6
-                            ss6 = 2
+                    For ic = 0 To st1.Length - 1
+                        If st1.Substring(ic, 1) = "√" Then
+                            g3.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                            i = m + 15 + 5
+                            m = m + 15 + 2
+                            f = 6
+                            n = 2
                             GoTo 1
                         End If
-                        If ss1.Substring(ij, 1) = "Æ" Then
-                            g3.DrawString("+", fnt, Brushes.Black, ss7 + i3, yy - 14)
-                            g3.DrawString("-", fnt, Brushes.Black, ss7 + i3, yy - 4)
-                            ss7 = ss7 + 14
+                        If st1.Substring(ic, 1) = "Æ" Then
+                            g3.DrawString("+", fnt, Brushes.Black, m + o, yy - 14)
+                            g3.DrawString("-", fnt, Brushes.Black, m + o, yy - 4)
+                            m = m + 14
 
                             GoTo 1
                         End If
-                        If ss1.Substring(ij, 1) = "^" Then
-                            g3.DrawString("2", fntt, Brushes.Black, ss7 + i3 + 4, yy - 12)
-                            ss7 = ss7 + 10
+                        If st1.Substring(ic, 1) = "^" Then
+                            g3.DrawString("2", fntt, Brushes.Black, m + o + 4, yy - 12)
+                            m = m + 10
                             GoTo 1
                         End If
-                        If ss1.Substring(ij, 1) >= "a" And ss1.Substring(ij, 1) <= "z" Then
-                            g3.DrawString(ss1.Substring(ij, 1), fntcc, Brushes.Black, ss7 + i3, yy - 12 - 5 + 2)
+                        If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                            g3.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m + o, yy - 12 - 5 + 2)
                         Else
-                            g3.DrawString(ss1.Substring(ij, 1), fnt, Brushes.Black, ss7 + i3, yy - 12)
+                            g3.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m + o, yy - 12)
                         End If
-                        ss7 = ss7 + 14
+                        m = m + 14
 
-1:                      If ss8 = 6 Then
-                            If ss1.Substring(ij, 1) = "+" Or ss1.Substring(ij, 1) = "-" Then
-                                nextxx = ss7 + 5 - 14
+1:                      If f = 6 Then
+                            If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
+                                j = m + 5 - 14
                             End If
                         End If
                     Next
-                    For ij = 0 To ss2.Length - 1
-                        If ss2.Substring(ij, 1) >= "a" And ss2.Substring(ij, 1) <= "z" Then
-                            g3.DrawString(ss2.Substring(ij, 1), fntcc, Brushes.Black, xx + ku + 5 + 15 * ij, 23 + yy - 12 - 5 + 2)
+                    For ic = 0 To st2.Length - 1
+                        If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                            g3.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12 - 5 + 2)
                         Else
-                            g3.DrawString(ss2.Substring(ij, 1), fnt, Brushes.Black, xx + ku + 5 + 15 * ij, 23 + yy - 12)
+                            g3.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + 15 * ic, 23 + yy - 12)
                         End If
                     Next
-                    boshi = ss2.Length * 13 + 5
-                    g3.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 13, 23 + 2 + yy - 12)
-                    ku = ku + boshi + 7 + 5
-                    i1 = i1 + ss2.Length + 1
+                    l = st2.Length * 13 + 5
+                    g3.DrawLine(pen1b, xx + xpl + 5, 23 + 2 + yy - 12, xx + xpl + l + 13, 23 + 2 + yy - 12)
+                    xpl = xpl + l + 7 + 5
+                    rei2 = rei2 + st2.Length + 1
                 Else
-                    i3 = (ss1.Length - ss2.Length) * 7
-                    ss7 = xx + ku + 5
-                    ss8 = 0
-                    ss4 = 0
-                    ss5 = 0
-                    ss6 = 0
-                    nextxx = 0
+                    o = (st1.Length - st2.Length) * 7
+                    m = xx + xpl + 5
+                    f = 0
+                    i = 0
+                    k = 0
+                    n = 0
+                    j = 0
 
-                    For ij = 0 To ss1.Length - 1
+                    For ic = 0 To st1.Length - 1
 
-                        If ss1.Substring(ij, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, ss7, yy - 12)
-                            ss4 = ss7 + 15 + 5
-                            ss7 = ss7 + 15 + 2
-                            ss8 = 6
-                            ss6 = 2
+                        If st1.Substring(ic, 1) = "√" Then
+                            g3.DrawString("√", fnt, Brushes.Black, m, yy - 12)
+                            i = m + 15 + 5
+                            m = m + 15 + 2
+                            f = 6
+                            n = 2
                             GoTo 3
                         End If
-                        If ss1.Substring(ij, 1) = "Æ" Then
-                            g3.DrawString("+", fnt, Brushes.Black, ss7, yy - 14)
-                            g3.DrawString("-", fnt, Brushes.Black, ss7, yy - 4)
-                            ss7 = ss7 + 14
+                        If st1.Substring(ic, 1) = "Æ" Then
+                            g3.DrawString("+", fnt, Brushes.Black, m, yy - 14)
+                            g3.DrawString("-", fnt, Brushes.Black, m, yy - 4)
+                            m = m + 14
 
                             GoTo 3
                         End If
-                        If ss1.Substring(ij, 1) = "^" Then
-                            g3.DrawString("2", fntt, Brushes.Black, ss7 + 4, yy - 12)
-                            ss7 = ss7 + 10
+                        If st1.Substring(ic, 1) = "^" Then
+                            g3.DrawString("2", fntt, Brushes.Black, m + 4, yy - 12)
+                            m = m + 10
                             GoTo 3
                         End If
-                        If ss1.Substring(ij, 1) >= "a" And ss1.Substring(ij, 1) <= "z" Then
-                            g3.DrawString(ss1.Substring(ij, 1), fntcc, Brushes.Black, ss7, yy - 12 - 5 + 2)
+                        If st1.Substring(ic, 1) >= "a" And st1.Substring(ic, 1) <= "z" Then
+                            g3.DrawString(st1.Substring(ic, 1), fntcc, Brushes.Black, m, yy - 12 - 5 + 2)
                         Else
-                            g3.DrawString(ss1.Substring(ij, 1), fnt, Brushes.Black, ss7, yy - 12)
+                            g3.DrawString(st1.Substring(ic, 1), fnt, Brushes.Black, m, yy - 12)
                         End If
-                        ss7 = ss7 + 14
+                        m = m + 14
 
-3:                      If ss8 = 6 Then
-                            If ss1.Substring(ij, 1) = "+" Or ss1.Substring(ij, 1) = "-" Then
-                                nextxx = ss7 + 5 - 14
+3:                      If f = 6 Then
+                            If st1.Substring(ic, 1) = "+" Or st1.Substring(ic, 1) = "-" Then
+                                j = m + 5 - 14
                             End If
                         End If
                     Next
-                    If ss8 = 6 Then
-                        ss5 = ss7 + 5
-                        If ss5 > nextxx And nextxx > 0 Then
-                            g3.DrawLine(pen1b, ss4, yy - 11, nextxx, yy - 11)
+                    If f = 6 Then
+                        k = m + 5
+                        If k > j And j > 0 Then
+                            g3.DrawLine(pen1b, i, yy - 11, j, yy - 11)
                         Else
-                            g3.DrawLine(pen1b, ss4, yy - 11, ss5, yy - 11)
+                            g3.DrawLine(pen1b, i, yy - 11, k, yy - 11)
                         End If
 
                     End If
-                    For ij = 0 To ss2.Length - 1
-                        If ss2.Substring(ij, 1) >= "a" And ss2.Substring(ij, 1) <= "z" Then
-                            g3.DrawString(ss2.Substring(ij, 1), fntcc, Brushes.Black, xx + ku + 5 + i3 + ss6 + 15 * ij, 23 + yy - 12 - 5 + 2)
+                    For ic = 0 To st2.Length - 1
+                        If st2.Substring(ic, 1) >= "a" And st2.Substring(ic, 1) <= "z" Then
+                            g3.DrawString(st2.Substring(ic, 1), fntcc, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12 - 5 + 2)
                         Else
-                            g3.DrawString(ss2.Substring(ij, 1), fnt, Brushes.Black, xx + ku + 5 + i3 + ss6 + 15 * ij, 23 + yy - 12)
+                            g3.DrawString(st2.Substring(ic, 1), fnt, Brushes.Black, xx + xpl + 5 + o + n + 15 * ic, 23 + yy - 12)
                         End If
                     Next
-                    boshi = ss1.Length * 14 + 5
-                    g3.DrawLine(pen1b, xx + ku + 5, 23 + 2 + yy - 12, xx + ku + boshi + 7 + ss8, 23 + 2 + yy - 12)
-                    ku = ku + boshi + 7 + 5 + ss8 - 5
-                    i1 = i1 + ss1.Length + 1
+                    l = st1.Length * 14 + 5
+                    g3.DrawLine(pen1b, xx + xpl + 5, 23 + 2 + yy - 12, xx + xpl + l + 7 + f, 23 + 2 + yy - 12)
+                    xpl = xpl + l + 7 + 5 + f - 5
+                    rei2 = rei2 + st1.Length + 1
                 End If
 
 
             Else
-                g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + ku, yy)
+                g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fnt, Brushes.Black, xx + xpl, yy)
 
                 If Microsoft.VisualBasic.Left(st, 1).Length = LenB(Microsoft.VisualBasic.Left(st, 1)) Then
-                    ku = ku + 14
-                    i1 = i1 + 1
+                    xpl = xpl + 14
+                    rei2 = rei2 + 1
                 Else
                     If Microsoft.VisualBasic.Left(st, 1) = "°" Then
-                        ku = ku + 12
+                        xpl = xpl + 12
 
                     Else
-                        ku = ku + 28
+                        xpl = xpl + 28
 
                     End If
-                    i1 = i1 + 2
+                    rei2 = rei2 + 2
                 End If
             End If
-2:          If i1 >= su * 2 Or ku > 27 * su Then
+2:          If rei2 >= su * 2 Or xpl > 27 * su Then
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
-                    g3.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + ku, yy)
+                    g3.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, xx + xpl, yy)
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
-                shobi = ku
-                i1 = 0
-                yy = yy + ii
-                ku = 0
+                rei3 = xpl
+                rei2 = 0
+                yy = yy + rei
+                xpl = 0
             End If
             st = st.Remove(0, 1)
         Next
-        g6.Dispose()
-        imgg.Dispose()
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the 20 problems from the slot combo boxes. Slot n keeps two strings at mondai(n) and
