@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class AllSeriesTests
     Private Shared Function waku(ByVal f As Form, ByVal n As Integer) As ComboBox
-        Return CType(f.Controls.Find("ComboBox" & n, True)(0), ComboBox)
+        Return f.Controls.Find("ComboBox" & n, True)(0)
     End Function
 
     ''' <summary>

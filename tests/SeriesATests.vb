@@ -10,7 +10,7 @@ Public Class SeriesATests
     End Sub
 
     Private Function waku(ByVal n As Integer) As ComboBox
-        Return CType(f.Controls.Find("ComboBox" & n, True)(0), ComboBox)
+        Return f.Controls.Find("ComboBox" & n, True)(0)
     End Function
 
     <Fact>
