@@ -91,10 +91,9 @@ Public Class Form25
         Dim t1, t2 As String
         Dim lh, lh1, lw, sln1, len1, lt As Integer
         Dim ct, ct1, klen, plen, rt, i, i1, i0, x As Integer
-        ' These locals hide the form's img4 and g4, so the bracket branches draw into this 50x100
-        ' scratch image rather than the 600x600 field.
-        Dim img4 As New Bitmap(50, 100)
-        Dim g4 As Graphics = Graphics.FromImage(img4)
+        ' A fresh scratch bitmap is made for each call and used only to stretch brackets.
+        Dim canv As New Bitmap(50, 100)
+        Dim cg As Graphics = Graphics.FromImage(canv)
         Dim u1, u2 As String
         lh = 40
         yy = 12 + yy
@@ -118,27 +117,27 @@ Public Class Form25
                 ct = ct + 12
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Í" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString("(", fnt, Brushes.Black, -7, 0)
-                g.DrawImage(img4, xx + ct + 5, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("(", fnt, Brushes.Black, -7, 0)
+                g.DrawImage(canv, xx + ct + 5, yy - 12, 50, 200)
                 ct = ct + 11
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ì" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString(")", fnt, Brushes.Black, -4, 0)
-                g.DrawImage(img4, xx + ct + 3, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString(")", fnt, Brushes.Black, -4, 0)
+                g.DrawImage(canv, xx + ct + 3, yy - 12, 50, 200)
                 ct = ct + 14 - 5 + 3
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ú" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString("{", fnt, Brushes.Black, -7, 0)
-                g.DrawImage(img4, xx + ct + 5, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("{", fnt, Brushes.Black, -7, 0)
+                g.DrawImage(canv, xx + ct + 5, yy - 12, 50, 200)
                 ct = ct + 11
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ù" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString("}", fnt, Brushes.Black, -4, 0)
-                g.DrawImage(img4, xx + ct + 3, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("}", fnt, Brushes.Black, -4, 0)
+                g.DrawImage(canv, xx + ct + 3, yy - 12, 50, 200)
                 ct = ct + 14 - 5 + 3
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "&" Then
@@ -364,8 +363,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
-        g4.Dispose()
-        img4.Dispose()
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Follows the same rules as gyou2 but draws onto img3 through g3, an image only 230 px wide.
@@ -375,9 +374,8 @@ Public Class Form25
         Dim t1, t2 As String
         Dim lh, lh1, lw, sln1, len1, lt As Integer
         Dim ct, ct1, klen, plen, rt, i, i1, i0, x As Integer
-        ' These locals also hide the form's img4 and g4.
-        Dim img4 As New Bitmap(50, 100)
-        Dim g4 As Graphics = Graphics.FromImage(img4)
+        Dim canv As New Bitmap(50, 100)
+        Dim cg As Graphics = Graphics.FromImage(canv)
         Dim u1, u2 As String
         lh = 40
         yy = 12 + yy
@@ -397,27 +395,27 @@ Public Class Form25
                 ct = ct + 12
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Í" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString("(", fnt, Brushes.Black, -7, 0)
-                g3.DrawImage(img4, xx + ct + 5, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("(", fnt, Brushes.Black, -7, 0)
+                g3.DrawImage(canv, xx + ct + 5, yy - 12, 50, 200)
                 ct = ct + 11
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ì" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString(")", fnt, Brushes.Black, -4, 0)
-                g3.DrawImage(img4, xx + ct + 3, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString(")", fnt, Brushes.Black, -4, 0)
+                g3.DrawImage(canv, xx + ct + 3, yy - 12, 50, 200)
                 ct = ct + 14 - 5 + 3
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ú" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString("{", fnt, Brushes.Black, -7, 0)
-                g3.DrawImage(img4, xx + ct + 5, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("{", fnt, Brushes.Black, -7, 0)
+                g3.DrawImage(canv, xx + ct + 5, yy - 12, 50, 200)
                 ct = ct + 11
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ù" Then
-                g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
-                g4.DrawString("}", fnt, Brushes.Black, -4, 0)
-                g3.DrawImage(img4, xx + ct + 3, yy - 12, 50, 200)
+                cg.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                cg.DrawString("}", fnt, Brushes.Black, -4, 0)
+                g3.DrawImage(canv, xx + ct + 3, yy - 12, 50, 200)
                 ct = ct + 14 - 5 + 3
                 ct1 = ct1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "&" Then
@@ -623,8 +621,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
-        g4.Dispose()
-        img4.Dispose()
+        cg.Dispose()
+        canv.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the 20 problems from slots ComboBox1 to ComboBox20. Slot n's two equations go to
